@@ -452,9 +452,9 @@ Public Class clsCodiceFiscale
     Segn = Mid("ABCDEHLMPRST", Month(CDate(data)), 1)
 
     If sesso.Trim.ToUpper = "M" Then
-      giorno = Format(Day(CDate(data)), "00")
+      giorno = Format(DateAndTime.Day(CDate(data)), "00")
     Else
-      giorno = Format(Day(CDate(data)) + 40, "00")
+      giorno = Format(DateAndTime.Day(CDate(data)) + 40, "00")
     End If
 
     Return anno + Segn + giorno
