@@ -158,7 +158,10 @@ Public Class VeldalinZip
             _in = New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.Read)
             zipStream = New GZipStream(_in, CompressionMode.Decompress)
             Dim abCompressedSource(iInputLen - 1) As Byte
-            zipStream.Read(abCompressedSource, 0, iInputLen)
+            Dim iLetti As Integer = 0
+            Do While iLetti < iInputLen
+                iLetti += zipStream.Read(abCompressedSource, iLetti, iInputLen - iLetti)
+            Loop
             zipStream.Close()
 
             ' Output Original states on the disk
@@ -215,7 +218,10 @@ Public Class VeldalinZip
             _in = New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.Read)
             zipStream = New DeflateStream(_in, CompressionMode.Decompress)
             Dim abCompressedSource(iInputLen - 1) As Byte
-            zipStream.Read(abCompressedSource, 0, iInputLen)
+            Dim iLetti As Integer = 0
+            Do While iLetti < iInputLen
+                iLetti += zipStream.Read(abCompressedSource, iLetti, iInputLen - iLetti)
+            Loop
             zipStream.Close()
 
             ' Output Original states on the disk
@@ -248,9 +254,7 @@ Public Class VeldalinZip
         ' buffer is read.
         sw.Close()
         zipStream.Close()
-        ' GetBuffer returns the stream's whole internal array, which can be longer than the
-        ' data written.
-        Dim source() As Byte = ms.GetBuffer()
+        Dim source() As Byte = ms.ToArray()
         Return source
     End Function
 
@@ -259,7 +263,7 @@ Public Class VeldalinZip
         Dim zipStream As New GZipStream(memBuffer, CompressionMode.Compress)
         zipStream.Write(file, 0, file.Length)
         zipStream.Close()
-        Return memBuffer.GetBuffer()
+        Return memBuffer.ToArray()
     End Function
     Public Shared Function compressString(ByVal str As String) As String
         Dim sorgente() As Byte = Compress(str)

@@ -313,7 +313,6 @@ Public Module _Crypto
 
 		Dim parameters As CspParameters = New CspParameters(tipo)
 		parameters.KeyContainerName = chiave
-		parameters.Flags = CspProviderFlags.UseMachineKeyStore
 
 		Dim RSA As New RSACryptoServiceProvider(2048, parameters)
 
@@ -322,7 +321,6 @@ Public Module _Crypto
 		cipherbytes = RSA.Encrypt(plaintext, padding)
 		Dim test As RSAParameters = RSA.ExportParameters(True)
 		Dim DPtestDercher As Byte() = test.DP
-		RSA.PersistKeyInCsp = False
 		RSA.Clear()
 
 		Return cipherbytes
@@ -340,7 +338,7 @@ Public Module _Crypto
 		Dim buffer As Byte()
 
 		'conversione da stringa in buffer
-		buffer = System.Text.Encoding.Default.GetBytes(cipherText)
+		buffer = Stringhe._Stringhe.HexStringToBytes("0x" & cipherText)
 		Return DecodificaAsimmetrica(buffer, chiave, padding, tipo)
 	End Function
 
@@ -360,10 +358,7 @@ Public Module _Crypto
 		l_buffer = DecodificaAsimmetrica(cipherText, chiave, padding, tipo)
 
 		If Not IsNothing(l_buffer) Then
-			For Each myByte In l_buffer
-				MystrEnc &= myByte.ToString("x").PadLeft(2, "0"c)
-			Next
-			Return MystrEnc
+			Return System.Text.Encoding.Default.GetString(l_buffer)
 		Else
 			Return String.Empty
 		End If
@@ -383,7 +378,7 @@ Public Module _Crypto
 	Public Function DecodificaAsimmetrica(ByVal cipherText As Byte(), ByVal chiave As String, ByVal padding As Boolean, ByVal tipo As TypeASymmetric) As Byte()
 		Dim Plain As Byte()
 
-		Dim parameters As CspParameters = New CspParameters()
+		Dim parameters As CspParameters = New CspParameters(tipo)
 		parameters.KeyContainerName = chiave
 
 		Dim RSA As New RSACryptoServiceProvider(parameters)

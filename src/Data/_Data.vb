@@ -83,7 +83,7 @@ CONTROLLO_DATA:
     '''' </summary>
     Public Function StringToTimeSpan(ByVal time As String) As TimeSpan
         Dim Time_OK As String() = time.Split(":")
-        If Time_OK.Length < 2 And Time_OK.Length > 3 Then Throw New InvalidCastException
+        If Time_OK.Length < 2 Or Time_OK.Length > 3 Then Throw New InvalidCastException
 
         If Not IsNumeric(Time_OK(0)) Then Return Nothing
         If Not IsNumeric(Time_OK(1)) Then Return Nothing
