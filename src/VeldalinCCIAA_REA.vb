@@ -185,7 +185,7 @@ Public Class VeldalinCCIAA_REA
 
                     ' If Seleziona finds a code, the list is loaded with that code; otherwise the
                     ' value is passed exactly as typed.
-                    Dim camera As typeCCIAA.DatiCCIAA = _CCIAA.Seleziona(value)
+                    Dim camera As typeCCIAA.RisultatoCCIAA = _CCIAA.Seleziona(value)
                     If Stringhe._Stringhe.Assegna(camera.codCCIAA, "").Length <> 0 Then
                         _CCIAA.CaricaCBO(Me.cboCCIAA, camera.codCCIAA, _isRequired)
                     Else

@@ -338,7 +338,7 @@ Public Class VeldalinLocation
 
     Private Sub VeldalinLocation_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Load
         'imposto l'evento per la validazione condizionale
-        AddHandler Me.ValidatorGenerico.Validating, AddressOf onValidating
+        AddHandler Me.ValidatorGenerico.Validating, AddressOf Validazioni._Validazioni.onValidating
         ' This is the Overloads Refresh that loads both lists, not just a repaint.
         Me.Refresh()
     End Sub
