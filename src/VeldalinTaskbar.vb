@@ -51,13 +51,13 @@ Public Class VeldalinTaskbar
     If (Not (isInitialized)) Then Exit Sub
 
     _windowsTaskbar.ThumbnailToolBars.AddButtons(form.Handle, _
-                                               form.Taskbar.Buttons(myForm.myFormTaskbar.typeButton.btnPrevious), _
-                                               form.Taskbar.Buttons(myForm.myFormTaskbar.typeButton.btnNext), _
-                                               form.Taskbar.Buttons(myForm.myFormTaskbar.typeButton.btnSearch), _
-                                               form.Taskbar.Buttons(myForm.myFormTaskbar.typeButton.btnAdd), _
-                                               form.Taskbar.Buttons(myForm.myFormTaskbar.typeButton.btnDelete), _
-                                               form.Taskbar.Buttons(myForm.myFormTaskbar.typeButton.btnRefresh), _
-                                               form.Taskbar.Buttons(myForm.myFormTaskbar.typeButton.btnApply))
+                                               form.Taskbar.Buttons(myForm.myFormTaskbar.typeButton.primo), _
+                                               form.Taskbar.Buttons(myForm.myFormTaskbar.typeButton.secondo), _
+                                               form.Taskbar.Buttons(myForm.myFormTaskbar.typeButton.terzo), _
+                                               form.Taskbar.Buttons(myForm.myFormTaskbar.typeButton.quarto), _
+                                               form.Taskbar.Buttons(myForm.myFormTaskbar.typeButton.quinto), _
+                                               form.Taskbar.Buttons(myForm.myFormTaskbar.typeButton.sesto), _
+                                               form.Taskbar.Buttons(myForm.myFormTaskbar.typeButton.settimo))
   End Sub
 
   Public Shared Sub SetOverlayIcon(ByVal icon As Drawing.Icon, ByVal text As String)
@@ -119,7 +119,7 @@ Public Class VeldalinTaskbar
       Set(value As Boolean)
         If Not (myForms.isAvailable) Then Exit Property
 
-        myForms.MainForm.Taskbar.Button_Visible(index) = value
+        myForms.MainForm.Taskbar.Button_Visible(index, True) = value
       End Set
     End Property
 
@@ -127,7 +127,7 @@ Public Class VeldalinTaskbar
       Set(value As Boolean)
         If Not (myForms.isAvailable) Then Exit Property
 
-        myForms.MainForm.Taskbar.Button_Enabled(index) = value
+        myForms.MainForm.Taskbar.Button_Enabled(index, True) = value
       End Set
     End Property
 
@@ -135,7 +135,7 @@ Public Class VeldalinTaskbar
       Set(value As String)
         If Not (myForms.isAvailable) Then Exit Property
 
-        myForms.MainForm.Taskbar.Button_ToolTip(index) = value
+        myForms.MainForm.Taskbar.Button_ToolTip(index, True) = value
       End Set
     End Property
 
@@ -143,7 +143,7 @@ Public Class VeldalinTaskbar
       Set(value As Drawing.Icon)
         If Not (myForms.isAvailable) Then Exit Property
 
-        myForms.MainForm.Taskbar.Button_Icon(index) = value
+        myForms.MainForm.Taskbar.Button_Icon(index, True) = value
       End Set
     End Property
 

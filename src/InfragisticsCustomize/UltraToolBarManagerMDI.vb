@@ -123,14 +123,14 @@ Namespace InfragisticsCustomize
             ' A single-entry icon is used as is; otherwise the first 32x32 entry wins, and with
             ' none the logo stays Nothing and is not drawn.
             If multiCico.Header.Count = 1 Then
-                _image = multiCico.item(0).Icon.ToBitmap
+                _image = multiCico(0).Icon.ToBitmap
             Else
                 Dim cico As Drawing.Icon = Nothing
                 For i As Integer = 0 To multiCico.Header.Count - 1
-                    cico = multiCico.item(i).Icon
+                    cico = multiCico(i).Icon
                     ' Comparing the string forms compares both width and height.
                     If cico.Size.ToString = New Size(32, 32).ToString Then
-                        _image = multiCico.item(i).Icon.ToBitmap
+                        _image = multiCico(i).Icon.ToBitmap
                         Exit For
                     End If
                 Next

@@ -122,9 +122,12 @@ Namespace Infragistics.Win.UltraWinEditors
         End Sub
     End Class
 
+    ''' <summary>A date picker whose Value may be Nothing (shown blank).</summary>
     Public Class UltraDateTimeEditor
         Inherits DateTimePicker
         Implements ISupportInitialize
+        Private _null As Boolean
+        Public Property DropDownButtonDisplayStyle As ButtonDisplayStyle
         Public Property StyleSetName As String = ""
         Public Property Appearance As New Appearance
         Public Property MinDate As Date
@@ -139,10 +142,27 @@ Namespace Infragistics.Win.UltraWinEditors
         Private MinDate_ As Date
         Public Shadows Property Value As Object
             Get
+                If _null Then Return Nothing
                 Return MyBase.Value
             End Get
             Set(value As Object)
-                If value IsNot Nothing AndAlso Not IsDBNull(value) Then MyBase.Value = CDate(value)
+                If value Is Nothing OrElse IsDBNull(value) Then
+                    _null = True
+                    Format = DateTimePickerFormat.Custom
+                    CustomFormat = " "
+                Else
+                    _null = False
+                    Format = DateTimePickerFormat.Short
+                    MyBase.Value = CDate(value)
+                End If
+            End Set
+        End Property
+        Public Overrides Property Text As String
+            Get
+                Return If(_null, "", MyBase.Text)
+            End Get
+            Set(value As String)
+                If String.IsNullOrEmpty(value) Then Me.Value = Nothing Else Me.Value = CDate(value)
             End Set
         End Property
         Public Property DateTime As Date
@@ -155,6 +175,10 @@ Namespace Infragistics.Win.UltraWinEditors
         End Property
         Public Event ValueChanged As EventHandler
         Protected Overrides Sub OnValueChanged(ByVal eventargs As EventArgs)
+            If _null AndAlso Focused Then
+                _null = False
+                Format = DateTimePickerFormat.Short
+            End If
             MyBase.OnValueChanged(eventargs)
             RaiseEvent ValueChanged(Me, eventargs)
         End Sub
@@ -169,6 +193,8 @@ Namespace Infragistics.Win.UltraWinEditors
         Inherits FlowLayoutPanel
         Implements ISupportInitialize
         Private _checked As ValueListItem
+        Private _pendingIndex As Integer = -1
+        Public Property ItemSpacingVertical As Integer
         Public Property StyleSetName As String = ""
         Public Property Appearance As New Appearance
         Public ReadOnly Property Items As New ValueListItemsCollection
@@ -185,12 +211,17 @@ Namespace Infragistics.Win.UltraWinEditors
                 RaiseEvent ValueChanged(Me, EventArgs.Empty)
             End Set
         End Property
+        ''' <summary>Set before the items exist, it is applied when they are made.</summary>
         Public Property CheckedIndex As Integer
             Get
                 Return If(_checked Is Nothing, -1, Items.IndexOf(_checked))
             End Get
             Set(value As Integer)
-                CheckedItem = If(value < 0, Nothing, Items(value))
+                If value >= Items.Count Then
+                    _pendingIndex = value
+                Else
+                    CheckedItem = If(value < 0, Nothing, Items(value))
+                End If
             End Set
         End Property
         Public Property Value As Object
@@ -205,6 +236,8 @@ Namespace Infragistics.Win.UltraWinEditors
         End Sub
         ''' <summary>Makes the radio buttons for the items.</summary>
         Public Sub EndInit() Implements ISupportInitialize.EndInit
+            If _pendingIndex >= 0 AndAlso _pendingIndex < Items.Count Then _checked = Items(_pendingIndex)
+            _pendingIndex = -1
             Controls.Clear()
             For Each it In Items
                 Dim rb As New RadioButton With {.Text = it.DisplayText, .Tag = it, .AutoSize = True, .Checked = it Is _checked}
@@ -218,6 +251,7 @@ Namespace Infragistics.Win.UltraWinEditors
 
     Public Class UltraPictureBox
         Inherits PictureBox
+        Public Shadows Property BorderStyle As UIElementBorderStyle
         Public Property Appearance As New Appearance
         Public Property BorderShadowColor As Color
         Public Property ScaleImage As ScaleImage

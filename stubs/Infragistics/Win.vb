@@ -89,6 +89,11 @@ Namespace Infragistics.Win
         Image = 32
         AllRender = &HFFFF
     End Enum
+    Public Enum UIElementBorderStyle
+        [Default]
+        None
+        Solid
+    End Enum
     Public Enum UIElementButtonStyle
         [Default]
         Flat
@@ -346,6 +351,9 @@ Namespace Infragistics.Win
             Me.New(op, compareValue)
             Me.CaseSensitive = caseSensitive
         End Sub
+        Public Sub New(ByVal op As ConditionOperator, ByVal compareValue As Object, ByVal caseSensitive As Boolean, ByVal valueType As Type)
+            Me.New(op, compareValue, caseSensitive)
+        End Sub
         Public Function Matches(ByVal value As Object, ByVal contextProvider As IConditionContextProvider) As Boolean Implements ICondition.Matches
             Dim v As String = If(value Is Nothing OrElse IsDBNull(value), "", value.ToString)
             Dim c As String = If(CompareValue Is Nothing OrElse IsDBNull(CompareValue), "", CompareValue.ToString)
@@ -505,6 +513,11 @@ Namespace Infragistics.Win
         Public Overloads Function Add(ByVal dataValue As Object) As ValueListItem
             Return Add(dataValue, Convert.ToString(dataValue))
         End Function
+        Public Sub AddRange(ByVal items As ValueListItem())
+            For Each it In items
+                Add(it)
+            Next
+        End Sub
         Public Shadows Function GetEnumerator() As ValueListItemEnumerator
             Return New ValueListItemEnumerator(Me)
         End Function
@@ -543,7 +556,7 @@ Namespace Infragistics.Win
     End Class
 
     Public Class UIElementsCollection
-        Inherits List(Of UIElement)
+        Inherits ArrayList
         Public Shadows Function GetEnumerator() As UIElementEnumerator
             Return New UIElementEnumerator(Me)
         End Function
@@ -572,6 +585,7 @@ Namespace Infragistics.Win
     Public Class ImageUIElement
         Inherits UIElement
         Public Property Image As Image
+        Public Property CenterImage As Boolean
         Public Sub New(ByVal parent As UIElement, ByVal image As Image)
             MyBase.New(parent)
             Me.Image = image
