@@ -31,7 +31,7 @@ Public Module _Excel
         If IsNothing(xExcel) Then Return False
         Dim Salvato As Boolean = False
         Dim Uscita As Boolean = False
-        Dim nomeFile As String = cartella & nome & "_" & Now.ToString("yyyyMMdd_HHmmss") & ".xls"
+        Dim nomeFile As String = System.IO.Path.Combine(cartella, nome & "_" & Now.ToString("yyyyMMdd_HHmmss") & ".xls")
         While Not Uscita
             Try
                 xExcel.Save(nomeFile)
