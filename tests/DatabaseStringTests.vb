@@ -1,6 +1,5 @@
 Public Class DatabaseStringTests
-    ' Connection string and quote escaping (job 17). Excluded from the build in
-    ' SyveRen.Tests.vbproj until src/Databases builds (it waits for the Infragistics stand-in).
+    ' Connection string and quote escaping (job 17).
 
     <Fact>
     Public Sub StringaConnessioneEApici()
