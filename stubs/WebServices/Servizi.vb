@@ -72,6 +72,14 @@ Public MustInherit Class Servizio
         Return ds
     End Function
 
+    ' A DataSet as the services' string answers carry it: XML with its schema, so even an empty
+    ' result reads back with its tables.
+    Protected Shared Function Testo(ds As DataSet) As String
+        Dim sw As New StringWriter
+        ds.WriteXml(sw, XmlWriteMode.WriteSchema)
+        Return sw.ToString()
+    End Function
+
     Protected Shared Function Scelte(tabella As String, filtro As String) As DataTable
         Dim t = Dati.Tables(tabella).Clone()
         For Each r In Dati.Tables(tabella).Select(filtro)
@@ -187,7 +195,7 @@ Public Class Prepagato
     End Function
 
     Public Function elencoContoPrepagatoXml(Auth As String, TimeStamp As String, CodiceFiscale As String, FlagAttivato As String) As String
-        Return elencoContoPrepagato(Auth, TimeStamp, CodiceFiscale, FlagAttivato).GetXml()
+        Return Testo(elencoContoPrepagato(Auth, TimeStamp, CodiceFiscale, FlagAttivato))
     End Function
 
     Public Function elencoContoPrepagatoPsw(Auth As String, TimeStamp As String, CodiceFiscale As String, Password As String, FlagAttivato As String) As DataSet
@@ -225,7 +233,7 @@ Public Class Prepagato
     End Function
 End Class
 
-' Company register stand-in: searches the companies of table Impresa; answers are DataSet XML.
+' Company register stand-in: searches the companies of table Impresa; answers are DataSet XML with schema.
 Public Class ASSI
     Inherits Servizio
 
@@ -265,7 +273,7 @@ Public Class ASSI
     End Function
 
     Public Function GetListinoPrepagato(Auth As String, TimeStamp As String, software As String) As String
-        Return Insieme("Listino", Scelte("Prodotto", "Listino = 'ASSI'")).GetXml()
+        Return Testo(Insieme("Listino", Scelte("Prodotto", "Listino = 'ASSI'")))
     End Function
 
     ' Charges a search to the customer: "OK;<id>", or "KO;Credito insufficiente" (unpaid).
@@ -275,7 +283,7 @@ Public Class ASSI
     End Function
 
     Private Function Cerca(filtro As String, cciaa As String) As String
-        Return Insieme("Ricerca", Scelte("Impresa", filtro & If(String.IsNullOrEmpty(cciaa), "", " AND Cciaa = '" & Q(cciaa) & "'"))).GetXml()
+        Return Testo(Insieme("Ricerca", Scelte("Impresa", filtro & If(String.IsNullOrEmpty(cciaa), "", " AND Cciaa = '" & Q(cciaa) & "'"))))
     End Function
 
     Private Function Richiesta(id As String) As String()
