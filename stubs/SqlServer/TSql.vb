@@ -1,6 +1,6 @@
 ' Stand-in for Microsoft SQL Server: a small T-SQL to SQLite translation.
-' Tokens are rewritten, never whole statements: N'..' literals, dbo. prefixes, ISNULL, CONVERT(type, x),
-' + between strings, TOP n, CLUSTERED. sys.* names are real tables of an attached database, and
+' Tokens are rewritten, never whole statements: N'..' literals, dbo. prefixes, ISNULL/LEN/SUBSTRING, CONVERT(type, x),
+' + between strings, TOP n, CLUSTERED, (MAX). sys.* names are real tables of an attached database, and
 ' DB_ID and GETDATE are SQLite functions (see Engine). Square brackets are SQLite identifiers already.
 
 Friend Enum TokenKind
@@ -146,6 +146,8 @@ Friend Class Translator
     Private ReadOnly _columns As List(Of String()) ' table, column, declared type
     Private ReadOnly _params As Dictionary(Of String, Object)
     Private ReadOnly _tables As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
+    Private Shared ReadOnly Renamed As New Dictionary(Of String, String)(StringComparer.OrdinalIgnoreCase) From {
+        {"ISNULL", "ifnull"}, {"LEN", "length"}, {"SUBSTRING", "substr"}}
 
     Public Sub New(ByVal columns As List(Of String()), ByVal params As Dictionary(Of String, Object), ByVal stmt As List(Of Token))
         _columns = columns
@@ -180,8 +182,10 @@ Friend Class Translator
             If String.Equals(t.Name, "dbo", StringComparison.OrdinalIgnoreCase) AndAlso i + 1 < toks.Count AndAlso toks(i + 1).Is(".") Then
                 i += 1
             ElseIf t.Is("CLUSTERED") OrElse t.Is("NONCLUSTERED") Then
-            ElseIf t.Is("ISNULL") AndAlso nextIsOpen Then
-                sb.Append("ifnull")
+            ElseIf t.Is("(") AndAlso i + 2 < toks.Count AndAlso toks(i + 1).Is("MAX") AndAlso toks(i + 2).Is(")") Then
+                i += 2 ' NVARCHAR(MAX): SQLite type names take numbers only
+            ElseIf t.Kind = TokenKind.Word AndAlso nextIsOpen AndAlso Renamed.ContainsKey(t.Text) Then
+                sb.Append(Renamed(t.Text))
             ElseIf t.Is("CONVERT") AndAlso nextIsOpen Then
                 Dim e As Integer = Closing(toks, i + 1)
                 Dim args As List(Of List(Of Token)) = SplitTop(toks, i + 2, e - 1)

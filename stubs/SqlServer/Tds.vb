@@ -149,7 +149,7 @@ Friend Class TdsWriter
                 Case SqlType.Bit : [Byte](1) : [Byte](If(CBool(v), 1, 0))
                 Case SqlType.Float : [Byte](8) : Bytes(BitConverter.GetBytes(CDbl(v)))
                 Case SqlType.Decimal
-                    Dim d As Decimal = Math.Round(CDec(v), c.Scale)
+                    Dim d As Decimal = Math.Round(CDec(v), c.Scale, MidpointRounding.AwayFromZero)
                     Dim bits As Integer() = Decimal.GetBits(Decimal.Truncate(Math.Abs(d) * CDec(10 ^ c.Scale)))
                     [Byte](17) : [Byte](If(d < 0, 0, 1))
                     Int(bits(0)) : Int(bits(1)) : Int(bits(2)) : Int(0)
