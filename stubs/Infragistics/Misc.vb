@@ -282,7 +282,8 @@ Namespace Infragistics.Win.Misc
             ElseIf s.DataType IsNot Nothing AndAlso Not IsConvertible(value, s.DataType) Then
                 status = ValidationStatus.DataConversionFailed
             End If
-            If status = ValidationStatus.Ok AndAlso s.Condition IsNot Nothing AndAlso Not s.Condition.Matches(value, Nothing) Then status = ValidationStatus.ConditionFailed
+            ' An empty value that is not required is valid: its condition is not asked.
+            If status = ValidationStatus.Ok AndAlso Not empty AndAlso s.Condition IsNot Nothing AndAlso Not s.Condition.Matches(value, Nothing) Then status = ValidationStatus.ConditionFailed
             Dim e As New ValidatingEventArgs With {.Control = c, .ValidationSettings = s, .IsValid = (status = ValidationStatus.Ok), .Value = value, .Status = status}
             RaiseEvent Validating(Me, e)
             If e.IsValid Then

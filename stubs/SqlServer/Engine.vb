@@ -37,7 +37,8 @@ Friend Class Engine
     Private ReadOnly _columns As New List(Of String())
     Public ReadOnly DatabaseName As String
 
-    Public Sub New(ByVal dbFile As String, ByVal schemaPath As String)
+    ''' <summary>Opens the SQLite file; an empty one gets the tables and rows of the scripts, in order.</summary>
+    Public Sub New(ByVal dbFile As String, ByVal ParamArray scripts() As String)
         DatabaseName = Path.GetFileNameWithoutExtension(dbFile)
         DatabaseNames = {"master", "tempdb", "model", "msdb", DatabaseName}
         SqliteFunction.RegisterFunction(GetType(DbIdFunction))
@@ -52,9 +53,11 @@ Friend Class Engine
             Run("INSERT INTO sys.databases VALUES (@id, @name)", i + 1, DatabaseNames(i))
         Next
         If UserTables().Count = 0 Then
-            For Each batch As String In Regex.Split(File.ReadAllText(schemaPath), "^\s*GO\s*$", RegexOptions.Multiline Or RegexOptions.IgnoreCase)
-                For Each r As StatementResult In Execute(batch, New Dictionary(Of String, Object), DatabaseName)
-                    If r.ErrorMessage IsNot Nothing Then Throw New InvalidDataException(schemaPath & ": " & r.ErrorMessage)
+            For Each schemaPath In scripts
+                For Each batch As String In Regex.Split(File.ReadAllText(schemaPath), "^\s*GO\s*$", RegexOptions.Multiline Or RegexOptions.IgnoreCase)
+                    For Each r As StatementResult In Execute(batch, New Dictionary(Of String, Object), DatabaseName)
+                        If r.ErrorMessage IsNot Nothing Then Throw New InvalidDataException(schemaPath & ": " & r.ErrorMessage)
+                    Next
                 Next
             Next
         End If

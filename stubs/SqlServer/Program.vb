@@ -4,7 +4,7 @@
 ' Mono.Data.Sqlite. The tables come from the shipped T-SQL script; the database name is the SQLite
 ' file's name without extension.
 '
-' Usage: mono SqlServerStandIn.exe <port> [<SQLite file>] [<schema script>]
+' Usage: mono SqlServerStandIn.exe <port> [<SQLite file>] [<schema script> [<data script> ...]]
 '   defaults: SqlServerStandIn.db in the current folder, Schema.sql next to this program.
 Imports System.Net
 Imports System.Net.Sockets
@@ -13,14 +13,14 @@ Module Program
 
     Function Main(ByVal args() As String) As Integer
         If args.Length < 1 Then
-            Console.Error.WriteLine("Usage: SqlServerStandIn <port> [<SQLite file>] [<schema script>]")
+            Console.Error.WriteLine("Usage: SqlServerStandIn <port> [<SQLite file>] [<schema script> [<data script> ...]]")
             Return 2
         End If
         Dim port As Integer = CInt(args(0))
         Dim dbFile As String = If(args.Length > 1, args(1), "SqlServerStandIn.db")
-        Dim schema As String = If(args.Length > 2, args(2), Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Schema.sql"))
+        Dim scripts As String() = If(args.Length > 2, args.Skip(2).ToArray, {Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "Schema.sql")})
 
-        Dim engine As New Engine(dbFile, schema)
+        Dim engine As New Engine(dbFile, scripts)
         Dim listener As New TcpListener(IPAddress.Loopback, port)
         listener.Start()
         Console.WriteLine("SQL Server stand-in: database [" & engine.DatabaseName & "] on 127.0.0.1," & port)
