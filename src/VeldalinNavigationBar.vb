@@ -137,7 +137,7 @@ Public Class VeldalinNavigationBar
     End Property
 
 
-    Private Sub OnEndInit()
+    Protected Overrides Sub OnEndInit()
         MyBase.OnEndInit()
 
         ' The button is added only at run time, and only once. Its key must match "btnaggiorna" in
