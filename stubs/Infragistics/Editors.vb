@@ -267,7 +267,7 @@ Namespace Infragistics.Win.UltraWinMaskedEdit
             Set(value As String)
                 _inputMask = value
                 Dim m As String = value.Replace("dd", "00").Replace("MM", "00").Replace("yyyy", "0000").Replace("9", "0").Replace("?", "L").Replace("a", "A")
-                Mask = m
+                If Mask <> m Then Mask = m ' Mono clears the text on any Mask set, even to the same mask
             End Set
         End Property
         ''' <summary>Literals and typed characters, prompts left out; "" when nothing is typed and the mask starts with an input position.</summary>
@@ -275,16 +275,12 @@ Namespace Infragistics.Win.UltraWinMaskedEdit
             Get
                 If String.IsNullOrEmpty(Mask) Then Return MyBase.Text
                 Dim p = MaskedTextProvider
+                Dim d As String = p.ToDisplayString
                 Dim sb As New System.Text.StringBuilder
-                For i = 0 To p.Length - 1
-                    If p.IsEditPosition(i) Then
-                        If p.IsAvailablePosition(i) Then Continue For
-                        sb.Append(p(i))
-                    Else
-                        sb.Append(p(i))
-                    End If
+                For i = 0 To d.Length - 1
+                    If Not (p.IsEditPosition(i) AndAlso d(i) = PromptChar) Then sb.Append(d(i))
                 Next
-                If p.AssignedEditPositionCount = 0 AndAlso p.IsEditPosition(0) AndAlso sb.ToString.All(Function(c) Not Char.IsLetterOrDigit(c)) AndAlso Not _inputMask.Contains(".") Then Return ""
+                If p.IsEditPosition(0) AndAlso Not sb.ToString.Any(AddressOf Char.IsLetterOrDigit) AndAlso Not _inputMask.Contains(".") Then Return ""
                 Return sb.ToString
             End Get
             Set(value As String)
@@ -299,6 +295,16 @@ Namespace Infragistics.Win.UltraWinMaskedEdit
                 Text = Convert.ToString(value)
             End Set
         End Property
+        Private Shared ReadOnly KeyPressKey As Object = If(Type.GetType("Mono.Runtime") Is Nothing, Nothing, GetType(Control).GetField("KeyPressEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing))
+        ''' <summary>Mono's MaskedTextBox takes a typed character without raising KeyPress: raise it first, so a handler can change or refuse the key.</summary>
+        Protected Overrides Sub OnKeyPress(ByVal e As KeyPressEventArgs)
+            If KeyPressKey IsNot Nothing Then
+                Dim h = TryCast(Events(KeyPressKey), KeyPressEventHandler)
+                If h IsNot Nothing Then h(Me, e)
+                If e.Handled Then Return
+            End If
+            MyBase.OnKeyPress(e)
+        End Sub
         Protected Overrides Function CreateAccessibilityInstance() As AccessibleObject
             Return New DisplayAccessibleObject(Me)
         End Function
