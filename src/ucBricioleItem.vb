@@ -156,7 +156,7 @@ Public Class ucBricioleItem
 
 #Region "Gestione Eventi"
 
-    Private Sub lbl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblImage.Click
+    Private Sub lbl_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblImage.Click, lblText.Click
         If _enabledClick Then
             ' Handlers get the control's Name, not its caption, so crumbs are told apart by Name.
             RaiseEvent CrumbClicked(Me, New CrumbEventHandler(Me.Name))
@@ -164,7 +164,7 @@ Public Class ucBricioleItem
 
     End Sub
 
-    Private Sub lbl_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblImage.DoubleClick
+    Private Sub lbl_DoubleClick(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles lblImage.DoubleClick, lblText.DoubleClick
         If _enabledClick Then
             RaiseEvent CrumbDoubleClicked(Me, New CrumbEventHandler(Me.Name))
         End If

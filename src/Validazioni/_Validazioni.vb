@@ -75,7 +75,7 @@ Public Module _Validazioni
         ' In its own group, this control is validated alone rather than with every control of its
         ' usual group.
         olup.ValidationGroup = validator.ValidationGroups("validation" & obj.Name)
-        olup.Condition = New OperatorCondition(ConditionOperator.Equals, obj.Text)
+        olup.Condition = New OperatorCondition(ConditionOperator.NotEquals, obj.Text)
         olup.NotificationSettings.Text = NotificationText
         validator.Validate("validation" & obj.Name, True, False)
         ' The background image is set after validation. Default and Errore keep whatever
@@ -87,7 +87,7 @@ Public Module _Validazioni
             Case typeValidazioni.Corretto
                 olup.ErrorAppearance.ImageBackground = My.Resources.backcolor_correct
         End Select
-        ' Without mantieniCondition, or with no earlier condition, the Equals condition on the
+        ' Without mantieniCondition, or with no earlier condition, the NotEquals condition on the
         ' captured text stays on the control for later validations.
         If mantieniCondition AndAlso Not IsNothing(oldCondition) Then
             olup.Condition = oldCondition

@@ -457,7 +457,7 @@ Namespace Infragistics.Win.UltraMessageBox
 
         Public Function ShowMessageBox(ByVal info As UltraMessageBoxInfo) As DialogResult
             Dim text As String = If(info.TextFormatted, info.Text)
-            If info.TextFormatted IsNot Nothing Then text = Net.WebUtility.HtmlDecode(text.Replace("<br/>", vbCrLf))
+            If info.TextFormatted IsNot Nothing Then text = Net.WebUtility.HtmlDecode(text.Replace(vbCr, "").Replace("<br/>", vbCrLf)) ' formatted text: a line break only where <br/> is
             Using f As New Form With {.Text = info.Caption, .FormBorderStyle = FormBorderStyle.FixedDialog, .StartPosition = FormStartPosition.CenterParent,
                                       .MinimizeBox = False, .MaximizeBox = False, .ShowInTaskbar = False, .AutoSize = True, .AutoSizeMode = AutoSizeMode.GrowAndShrink}
                 Dim layout As New TableLayoutPanel With {.AutoSize = True, .ColumnCount = 2, .Padding = New Padding(10)}

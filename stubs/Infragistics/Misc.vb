@@ -272,8 +272,16 @@ Namespace Infragistics.Win.Misc
         End Function
         Private Function ValidateOne(ByVal c As Control, ByVal s As ValidationSettings) As ValidationError
             Dim propName As String = s.ValidationPropertyName
-            If String.IsNullOrEmpty(propName) Then propName = If(c.GetType.GetProperty("Value", Type.EmptyTypes) IsNot Nothing, "Value", "Text")
-            Dim value As Object = CallByName(c, propName, CallType.Get)
+            Dim value As Object
+            If String.IsNullOrEmpty(propName) Then
+                ' The editor's own value: a property a derived control shadows (a date, a time span) is not what is validated.
+                Dim t As Type = c.GetType
+                While t IsNot Nothing AndAlso Not (t.Namespace & "").StartsWith("Infragistics") : t = t.BaseType : End While
+                Dim pi = If(t Is Nothing, Nothing, t.GetProperty("Value", Reflection.BindingFlags.Public Or Reflection.BindingFlags.Instance Or Reflection.BindingFlags.DeclaredOnly))
+                value = If(pi Is Nothing, CObj(c.Text), pi.GetValue(c))
+            Else
+                value = CallByName(c, propName, CallType.Get)
+            End If
             Dim status As ValidationStatus = ValidationStatus.Ok
             Dim empty As Boolean = value Is Nothing OrElse IsDBNull(value) OrElse (TypeOf value Is String AndAlso If(s.EmptyValueCriteria = EmptyValueCriteria.NullOrEmptyStringOrWhiteSpace, CStr(value).Trim, CStr(value)).Length = 0) _
                 OrElse (s.EmptyValueCriteria = EmptyValueCriteria.Zero AndAlso IsNumeric(value) AndAlso CDec(value) = 0)
@@ -324,6 +332,7 @@ Namespace Infragistics.Win.Misc
         Public Property Parent As UltraNavigationBarLocation
         Friend Bar As UltraNavigationBar
         Friend Initialized As Boolean
+        Friend Asked As Boolean
         Public ReadOnly Property Locations As UltraNavigationBarLocationsCollection
         Public Sub New(ByVal bar As UltraNavigationBar, ByVal parent As UltraNavigationBarLocation, ByVal key As String)
             Me.Bar = bar
@@ -348,8 +357,9 @@ Namespace Infragistics.Win.Misc
         End Function
         ''' <summary>Drops the children; with recursive, their children too. They are asked for again when needed.</summary>
         Public Sub ResetLocations(ByVal recursive As Boolean)
-            Locations.Clear()
+            Locations.RemoveAll(Function(l) l.Asked)
             Initialized = False
+            If recursive Then Locations.ForEach(Sub(l) l.ResetLocations(True))
         End Sub
     End Class
 
@@ -365,8 +375,8 @@ Namespace Infragistics.Win.Misc
         Public Overloads Function Add(ByVal key As String, ByVal text As String) As UltraNavigationBarLocation
             Dim l As New UltraNavigationBarLocation(_owner.Bar, _owner, key) With {.Text = text}
             l.DisplayText = l.Text
+            l.Asked = _owner.Bar IsNot Nothing AndAlso _owner.Bar.Asking
             MyBase.Add(l)
-            _owner.Initialized = True
             Return l
         End Function
         Public Function Exists(ByVal key As String) As Boolean
@@ -403,6 +413,8 @@ Namespace Infragistics.Win.Misc
         Private ReadOnly _buttons As New FlowLayoutPanel With {.Dock = DockStyle.Right, .AutoSize = True}
         Private ReadOnly _children As New ComboBox With {.Dock = DockStyle.Right, .DropDownStyle = ComboBoxStyle.DropDownList}
         Private _selected As UltraNavigationBarLocation
+        ''' <summary>True while InitializeLocations runs: the locations added then are the ones ResetLocations drops.</summary>
+        Friend Asking As Boolean
         Public Event ActionButtonClicked As EventHandler(Of UltraWinNavigationBar.ActionButtonEventArgs)
         Public Event InitializeLocations As EventHandler(Of UltraWinNavigationBar.InitializeLocationsEventArgs)
         Public Event NavigationPathParseError As EventHandler(Of UltraWinNavigationBar.NavigationPathParseErrorEventArgs)
@@ -442,9 +454,14 @@ Namespace Infragistics.Win.Misc
         End Property
         ''' <summary>The children of a location, asked for through InitializeLocations the first time.</summary>
         Public Function GetLocations(ByVal parent As UltraNavigationBarLocation) As UltraNavigationBarLocationsCollection
-            If Not parent.Initialized AndAlso parent.Locations.Count = 0 Then
+            If Not parent.Initialized Then
                 parent.Initialized = True
-                RaiseEvent InitializeLocations(Me, New UltraWinNavigationBar.InitializeLocationsEventArgs(parent))
+                Asking = True
+                Try
+                    RaiseEvent InitializeLocations(Me, New UltraWinNavigationBar.InitializeLocationsEventArgs(parent))
+                Finally
+                    Asking = False
+                End Try
             End If
             Return parent.Locations
         End Function
@@ -478,11 +495,15 @@ Namespace Infragistics.Win.Misc
         End Sub
         Public Sub EndInit() Implements ISupportInitialize.EndInit
             OnEndInit()
+            ShowActionButtons()
         End Sub
         Protected Overridable Sub OnEndInit()
+        End Sub
+        ''' <summary>One button per action button, added after OnEndInit so buttons added there show too.</summary>
+        Private Sub ShowActionButtons()
             _buttons.Controls.Clear()
             For Each b In ActionButtons
-                Dim btn As New Button With {.Text = "↻", .Width = 24, .Tag = b.Key}
+                Dim btn As New Button With {.Text = "↻", .Width = 24, .Tag = b.Key, .Name = b.Key}
                 AddHandler btn.Click, Sub(s, e) PerformActionButtonClick(CStr(CType(s, Button).Tag))
                 _buttons.Controls.Add(btn)
             Next
