@@ -122,65 +122,50 @@ Namespace Infragistics.Win.UltraWinEditors
         End Sub
     End Class
 
-    ''' <summary>A date picker whose Value may be Nothing (shown blank).</summary>
+    ''' <summary>A date field typed in the culture's short date order (two-digit day and month, four-digit year); Value is the date, or Nothing while the field is empty or incomplete.</summary>
     Public Class UltraDateTimeEditor
-        Inherits DateTimePicker
+        Inherits MaskedTextBox
         Implements ISupportInitialize
-        Private _null As Boolean
+        Private ReadOnly FORMATO As String = System.Text.RegularExpressions.Regex.Replace(System.Text.RegularExpressions.Regex.Replace(System.Text.RegularExpressions.Regex.Replace(Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern, "d+", "dd"), "M+", "MM"), "y+", "yyyy")
         Public Property DropDownButtonDisplayStyle As ButtonDisplayStyle
         Public Property StyleSetName As String = ""
         Public Property Appearance As New Appearance
-        Public Property MinDate As Date
+        Public Property MinDate As Date = Date.MinValue
+        Public Event ValueChanged As EventHandler
+        Public Sub New()
+            Mask = System.Text.RegularExpressions.Regex.Replace(FORMATO, "[dMy]", "0")
+            PromptChar = "_"c
+        End Sub
+        Public Property Value As Object
             Get
-                Return MinDate_
-            End Get
-            Set(value As Date)
-                MinDate_ = value
-                MyBase.MinDate = value
-            End Set
-        End Property
-        Private MinDate_ As Date
-        Public Shadows Property Value As Object
-            Get
-                If _null Then Return Nothing
-                Return MyBase.Value
+                Dim d As Date
+                If MaskCompleted AndAlso Date.TryParseExact(MyBase.Text, FORMATO, Globalization.CultureInfo.CurrentCulture, Globalization.DateTimeStyles.None, d) AndAlso d >= MinDate Then Return d
+                Return Nothing
             End Get
             Set(value As Object)
-                If value Is Nothing OrElse IsDBNull(value) Then
-                    _null = True
-                    Format = DateTimePickerFormat.Custom
-                    CustomFormat = " "
-                Else
-                    _null = False
-                    Format = DateTimePickerFormat.Short
-                    MyBase.Value = CDate(value)
-                End If
-            End Set
-        End Property
-        Public Overrides Property Text As String
-            Get
-                Return If(_null, "", MyBase.Text)
-            End Get
-            Set(value As String)
-                If String.IsNullOrEmpty(value) Then Me.Value = Nothing Else Me.Value = CDate(value)
+                MyBase.Text = If(value Is Nothing OrElse IsDBNull(value), "", CDate(value).ToString(FORMATO, Globalization.CultureInfo.CurrentCulture))
             End Set
         End Property
         Public Property DateTime As Date
             Get
-                Return MyBase.Value
+                Return If(Value, Date.MinValue)
             End Get
             Set(value As Date)
-                MyBase.Value = value
+                Me.Value = value
             End Set
         End Property
-        Public Event ValueChanged As EventHandler
-        Protected Overrides Sub OnValueChanged(ByVal eventargs As EventArgs)
-            If _null AndAlso Focused Then
-                _null = False
-                Format = DateTimePickerFormat.Short
-            End If
-            MyBase.OnValueChanged(eventargs)
-            RaiseEvent ValueChanged(Me, eventargs)
+        ''' <summary>The date as typed, "" while no digit is typed.</summary>
+        Public Overrides Property Text As String
+            Get
+                Return If(MaskedTextProvider.AssignedEditPositionCount = 0, "", MyBase.Text)
+            End Get
+            Set(value As String)
+                MyBase.Text = value
+            End Set
+        End Property
+        Protected Overrides Sub OnTextChanged(ByVal e As EventArgs)
+            MyBase.OnTextChanged(e)
+            RaiseEvent ValueChanged(Me, e)
         End Sub
         Public Sub BeginInit() Implements ISupportInitialize.BeginInit
         End Sub
@@ -285,6 +270,7 @@ Namespace Infragistics.Win.UltraWinMaskedEdit
         Public Property StyleSetName As String = ""
         Public Property Appearance As New Appearance
         Private _inputMask As String = ""
+        Private _setting As Boolean
         Public Property EditAs As EditAsType
         ''' <summary>Bounds for a date mask.</summary>
         Public Property MinValue As Object = Date.MinValue
@@ -307,7 +293,7 @@ Namespace Infragistics.Win.UltraWinMaskedEdit
         ''' <summary>Literals and typed characters, prompts left out; "" when nothing is typed and the mask starts with an input position.</summary>
         Public Overrides Property Text As String
             Get
-                If String.IsNullOrEmpty(Mask) Then Return MyBase.Text
+                If _setting OrElse String.IsNullOrEmpty(Mask) Then Return MyBase.Text
                 Dim p = MaskedTextProvider
                 Dim d As String = p.ToDisplayString
                 Dim sb As New System.Text.StringBuilder
@@ -318,7 +304,13 @@ Namespace Infragistics.Win.UltraWinMaskedEdit
                 Return sb.ToString
             End Get
             Set(value As String)
-                MyBase.Text = value
+                ' While the base sets the text it compares it with Text: it must see its own, or it keeps the old display.
+                _setting = True
+                Try
+                    MyBase.Text = value
+                Finally
+                    _setting = False
+                End Try
             End Set
         End Property
         Public Property Value As Object
