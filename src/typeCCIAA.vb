@@ -54,7 +54,7 @@ Public Class typeCCIAA
 
             '----------------------------------------------------------------------------
             Dim bandComune_ID As String = SELEZIONA_ID
-            value = _Databases.SqlInjection(value.Trim).ToUpper
+            value = value.Trim.ToUpper
             If Not IsNothing(value) AndAlso value.Length > 0 Then
                 Dim ris As RisultatoCCIAA = Seleziona(value)
 

@@ -85,7 +85,7 @@ Namespace VeldalinCondition
 					Dim tipoCol As String = tbl.Columns(_combo.ValueMember).DataType.ToString
 					Select Case tipoCol
 						Case GetType(String).ToString
-							value = _Databases.SqlInjection(Assegna(value, "").Trim.ToUpper)
+							value = Assegna(value, "").Trim.ToUpper
 							stringaCondizione = _combo.ValueMember & " = '" & _Databases.SqlInjection(value) & "'"
 						Case GetType(Date).ToString
 							stringaCondizione = _combo.ValueMember & " = '" & Format(CDate(value), "dd/MM/yyyy HH:mm") & "'"

@@ -104,6 +104,7 @@ Namespace VeldalinCondition
 			cln.Estinti = Me._estinti
 			cln.StatiEsteri = Me._statiEsteri
 			cln.Obbligatorio = Me._obbligatorio
+			cln.Tipo = Me._tipo
 			Return cln
 		End Function
 	End Class

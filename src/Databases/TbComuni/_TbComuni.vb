@@ -49,9 +49,8 @@ Public Module _TbComuni
 
             Dim val As String = ""
 
-            ' The lookup value is trimmed, passed through SqlInjection and upper-cased before it
-            ' is used in Select filters.
-            value = _Databases.SqlInjection(Stringhe.Assegna(value, "").Trim).ToUpper
+            ' The lookup value is trimmed and upper-cased; Seleziona escapes it for its filters.
+            value = Stringhe.Assegna(value, "").Trim.ToUpper
 
             If value.Length > 0 Then
                 Dim sel As typeComune = Seleziona(value)
@@ -104,7 +103,7 @@ Public Module _TbComuni
 
             Dim val As String = ""
 
-            value = _Databases.SqlInjection(Stringhe.Assegna(value, "").Trim).ToUpper
+            value = Stringhe.Assegna(value, "").Trim.ToUpper
 
             If value.Length > 0 Then
                 Dim sel As typeComune = Seleziona(value)
@@ -355,7 +354,7 @@ Public Module _TbComuni
     Function CheckValido(ByVal codiceCatastale As String, ByVal data As Date) As Boolean
         Dim comune As typeComune = Seleziona(codiceCatastale)
 
-        If Not IsNothing(comune) AndAlso comune.Descrizione.Length > 0 AndAlso comune.dataInizio.CompareTo(data) <= 0 AndAlso comune.dataFine.CompareTo(data) >= 0 Then
+        If Not String.IsNullOrEmpty(comune.Descrizione) AndAlso comune.dataInizio.CompareTo(data) <= 0 AndAlso comune.dataFine.CompareTo(data) >= 0 Then
             Return True
         Else
             Return False

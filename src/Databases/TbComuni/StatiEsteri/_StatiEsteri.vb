@@ -53,7 +53,7 @@ Public Module _StatiEsteri
         AggiungiSeleziona(dt, obbligatorio)
 
         Dim strCatCas As String = ""
-        value = SqlInjection(Stringhe._Stringhe.Assegna(value, "").Trim).ToUpper
+        value = Stringhe._Stringhe.Assegna(value, "").Trim.ToUpper
         If value.Length > 0 Then
             ' Searches every foreign row, not only the rows kept by the filter.
             Dim r As typeStatoEstero = Seleziona(value)
@@ -109,7 +109,7 @@ Public Module _StatiEsteri
         AggiungiSeleziona(dt, obbligatorio)
 
         Dim strCatCas As String = ""
-        value = SqlInjection(Stringhe._Stringhe.Assegna(value, "").Trim).ToUpper
+        value = Stringhe._Stringhe.Assegna(value, "").Trim.ToUpper
         If value.Length > 0 Then
             Dim r As typeStatoEstero = Seleziona(value)
             If Stringhe._Stringhe.Assegna(r.CodCat, "").Length > 0 Then
@@ -241,8 +241,8 @@ Public Module _StatiEsteri
             ' A null Value means the combo did not accept the code.
             If IsNothing(cbo.Value) Then
                 If Add_NotInList Then
-                    Dim dv As DataView = dt.DefaultView
-                    dv.RowFilter = dv.RowFilter & "(Includi = 1)"
+                    ' CaricaCBO's ToTable dropped the filtered-out rows, so the country's row is brought back.
+                    dt.ImportRow(DataTable_Comuni.Select("coCatCas = '" & r.CodCat & "'")(0))
                     dt.Select("coCatCas = '" & r.CodCat & "'")(0).Item("Includi") = True
                     cbo.Value = r.CodCat
                 End If
