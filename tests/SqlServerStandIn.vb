@@ -48,6 +48,14 @@ Public Class SqlServerStandIn
         ConnectionString = SyveRen.Databases._Databases.CreateStringConnection("127.0.0.1," & port, DatabaseName, "sa", "standin")
         SyveRen.Databases._Databases.StringaConnessione_Comuni = ConnectionString
         SyveRen.Databases._Databases.StringaConnessione_DLookup = ConnectionString
+
+        ' One shared data set: the library reads TbComuni once per process, so every row any test needs goes in here.
+        Execute("INSERT INTO TbComuni (CoCatCas, CoDescri, CoProvin, CoCAP, CoCAPGenerico, CoCan, CoCRE, CoCodIstat, DataInizioVal, DataFineVal) VALUES " &
+                "('H501', 'ROMA', 'RM', '00118', 0, 0, 8, '058091', '1871-01-01', NULL), ('A345', 'L''AQUILA', 'AQ', '67100', 1, 0, 1, '066049', '1861-03-17', NULL), " &
+                "('D620', 'FIUME', 'FU', '', 0, 1, 7, NULL, '1924-01-01', '1947-09-15'), ('Z112', 'GERMANIA', '', NULL, 0, 0, 0, NULL, '1861-01-01', NULL), " &
+                "('Z313', 'COSTA D''AVORIO', '', NULL, 0, 0, 0, NULL, '1960-08-07', NULL), ('Z118', 'JUGOSLAVIA', '', NULL, 0, 1, 0, NULL, '1918-12-01', '1992-04-27')")
+        Execute("INSERT INTO TbTipoToponimo (IdTipoToponimo, Descrizione, Attivo, IdTipoToponimoBase, Ordine) VALUES (1, 'VIA', 1, NULL, 1), (2, 'PIAZZA', 1, NULL, 1), (12, 'VIA PRIVATA', 1, 1, 1)")
+        Execute("INSERT INTO TbCCIAA (CodCCIAA, Descrizione) VALUES ('RM', 'ROMA'), ('MI', 'MILANO'), ('AQ', 'L''AQUILA')")
     End Sub
 
     ''' <summary>Runs one statement with values @p0, @p1 ... through SqlClient, e.g. to insert a test's rows.</summary>

@@ -326,6 +326,9 @@ Namespace Infragistics.Win.UltraWinGrid
                 Return r.DataRow(ValueMember)
             End Get
             Set(value As Object)
+                ' A value of another type (an enum for an integer column) is compared as the column's type.
+                Dim t As Type = If(View Is Nothing OrElse String.IsNullOrEmpty(ValueMember) OrElse Not View.Table.Columns.Contains(ValueMember), Nothing, View.Table.Columns(ValueMember).DataType)
+                If TypeOf value Is [Enum] AndAlso t IsNot Nothing Then value = Convert.ChangeType(value, t)
                 SelectedRow = Rows.FirstOrDefault(Function(r) Object.Equals(r.DataRow(ValueMember), value) OrElse (value IsNot Nothing AndAlso Convert.ToString(r.DataRow(ValueMember)) = Convert.ToString(value) AndAlso Convert.ToString(value).Length > 0))
             End Set
         End Property
