@@ -5,7 +5,7 @@ Public Class ucPulsantiera
     ''' Smallest size for Save and Close when their text is set, and the size ResetSalva and
     ''' ResetChiudi restore.
     ''' </summary>
-    Private DEFAULT_SIZE As Size
+    Private DEFAULT_SIZE As New Size(82, 22)
     ''' <summary>
     ''' In both progress layouts a bar narrower than this is hidden.
     ''' </summary>
@@ -15,7 +15,7 @@ Public Class ucPulsantiera
     ''' Keys of the buttons added through AddButton, in insertion order. Each key is also the Name
     ''' of a control in gbPulsanti.
     ''' </summary>
-    Private _buttons() As String
+    Private _buttons() As String = {}
 #End Region
 
 #Region "Private property - Buttons"
