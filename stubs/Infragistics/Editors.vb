@@ -301,7 +301,8 @@ Namespace Infragistics.Win.UltraWinMaskedEdit
             Set(value As String)
                 _inputMask = value
                 Dim m As String = value.Replace("dd", "00").Replace("MM", "00").Replace("yyyy", "0000").Replace("9", "0").Replace("?", "L").Replace("a", "A")
-                Mask = m
+                ' Setting the same mask again keeps what is typed.
+                If Mask <> m Then Mask = m
             End Set
         End Property
         ''' <summary>Literals and typed characters, prompts left out; "" when nothing is typed and the mask starts with an input position.</summary>
