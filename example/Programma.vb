@@ -2,6 +2,7 @@
 Module Programma
     Sub Main()
         Application.EnableVisualStyles()
+        SyveRen.Applicazioni.SetCultureInfo_ITA()
         SyveRen.Databases.StringaConnessione_Comuni = Configuration.ConfigurationManager.AppSettings("StringaConnessione_Comuni")
         Application.Run(New frmEsempio)
     End Sub
