@@ -188,28 +188,9 @@ Namespace Infragistics.Win.UltraWinGrid
     End Class
 
     Public Class RowEnumerator
-        Implements IEnumerator
-        Private ReadOnly _rows As IList
-        Private _i As Integer = -1
+        Inherits ListEnumerator(Of UltraGridRow)
         Public Sub New(ByVal rows As IList)
-            _rows = rows
-        End Sub
-        Public ReadOnly Property Current As UltraGridRow
-            Get
-                Return CType(_rows(_i), UltraGridRow)
-            End Get
-        End Property
-        Private ReadOnly Property CurrentObj As Object Implements IEnumerator.Current
-            Get
-                Return _rows(_i)
-            End Get
-        End Property
-        Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
-            _i += 1
-            Return _i < _rows.Count
-        End Function
-        Public Sub Reset() Implements IEnumerator.Reset
-            _i = -1
+            MyBase.New(rows)
         End Sub
     End Class
 

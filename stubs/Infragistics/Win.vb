@@ -462,16 +462,17 @@ Namespace Infragistics.Win
         End Function
     End Class
 
-    Public Class ValueListItemEnumerator
+    ''' <summary>Walks a list, typed by the class that inherits it.</summary>
+    Public Class ListEnumerator(Of T)
         Implements IEnumerator
         Private ReadOnly _items As IList
         Private _i As Integer = -1
         Public Sub New(ByVal items As IList)
             _items = items
         End Sub
-        Public ReadOnly Property Current As ValueListItem
+        Public ReadOnly Property Current As T
             Get
-                Return CType(_items(_i), ValueListItem)
+                Return CType(_items(_i), T)
             End Get
         End Property
         Private ReadOnly Property CurrentObj As Object Implements IEnumerator.Current
@@ -485,6 +486,13 @@ Namespace Infragistics.Win
         End Function
         Public Sub Reset() Implements IEnumerator.Reset
             _i = -1
+        End Sub
+    End Class
+
+    Public Class ValueListItemEnumerator
+        Inherits ListEnumerator(Of ValueListItem)
+        Public Sub New(ByVal items As IList)
+            MyBase.New(items)
         End Sub
     End Class
 
@@ -561,23 +569,9 @@ Namespace Infragistics.Win
             Return New UIElementEnumerator(Me)
         End Function
         Public Class UIElementEnumerator
-            Implements IEnumerator
-            Private ReadOnly _list As UIElementsCollection
-            Private _i As Integer = -1
+            Inherits ListEnumerator(Of Object)
             Public Sub New(ByVal list As UIElementsCollection)
-                _list = list
-            End Sub
-            Public ReadOnly Property Current As Object Implements IEnumerator.Current
-                Get
-                    Return _list(_i)
-                End Get
-            End Property
-            Public Function MoveNext() As Boolean Implements IEnumerator.MoveNext
-                _i += 1
-                Return _i < _list.Count
-            End Function
-            Public Sub Reset() Implements IEnumerator.Reset
-                _i = -1
+                MyBase.New(list)
             End Sub
         End Class
     End Class
