@@ -352,8 +352,6 @@ Public Module _Crypto
 	''' <remarks></remarks>
 	Public Function DecodificaAsimmetricaToString(ByVal cipherText As String, ByVal chiave As String, ByVal padding As Boolean, ByVal tipo As TypeASymmetric) As String
 		Dim l_buffer As Byte()
-		Dim MystrEnc As String = String.Empty
-		Dim myByte As Byte
 
 		l_buffer = DecodificaAsimmetrica(cipherText, chiave, padding, tipo)
 
