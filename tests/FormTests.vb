@@ -16,12 +16,15 @@ Public Class FormTests
         Using frm As New SyveRen.myForm With {.Size = New Size(300, 200)}
             Dim cambi As Integer = 0
             AddHandler frm.StatoChanged, Sub() cambi += 1
+            frm.Controls.Add(New Panel With {.BackColor = Color.Red, .Bounds = New Rectangle(20, 20, 60, 40)})
             frm.Show()
+            Application.DoEvents()
             frm.myDisattiva()
             Dim cattura = CType(frm.Controls("pcbDisattiva"), PictureBox)
             Assert.Equal(SyveRen.myForm.typestato.disattivo, frm.Stato)
             Assert.True(cattura.Visible)
             Assert.Equal(frm.Width, cattura.Image.Width)
+            Assert.Equal(Color.Red.ToArgb, CType(cattura.Image, Bitmap).GetPixel(40, 30).ToArgb)
             Premi(frm, "OnKeyUp", New KeyEventArgs(Keys.Control Or Keys.F5))
             Assert.Equal(SyveRen.myForm.typestato.attivo, frm.Stato)
             Assert.False(cattura.Visible)
