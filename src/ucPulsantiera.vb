@@ -930,7 +930,7 @@ Public Class ucPulsantiera
             RefreshButtonPosition()
         End Set
     End Property
-    Private _ProgWidthPercent As Integer
+    Private _ProgWidthPercent As Integer = 20
     <System.ComponentModel.Category("Veldalin Property"), System.ComponentModel.DefaultValue(20)> Public Property Progress_WidthPercent() As Integer
         Get
             Return _ProgWidthPercent
@@ -1038,7 +1038,7 @@ Public Class ucPulsantiera
             Me.Refresh()
         End Set
     End Property
-    Private _Increment As Integer
+    Private _Increment As Integer = 1
     <System.ComponentModel.Category("Veldalin Property"), System.ComponentModel.DefaultValue(1)> Public Property Progress_IncrementValue() As Integer
         Get
             Return _Increment

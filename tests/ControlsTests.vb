@@ -257,7 +257,7 @@ Public Class ControlsTests
 
     <Fact>
     Public Sub Pulsantiera()
-        Dim p As New ucPulsantiera
+        Dim p As New ucPulsantiera With {.Width = 580}
         Dim premuti As New List(Of String)
         AddHandler p.Clicked, Sub(s, e) premuti.Add(e.Button_Name)
         AddHandler p.btnSalva_Click, Sub() premuti.Add("Salva")
@@ -280,6 +280,12 @@ Public Class ControlsTests
             p.Descrizione = "Pronto"
             Assert.True(p.DescrizioneIsVisible)
             Assert.Equal(stampa.Right + 8, Trova(Of Control)(p, "lblDescrizione").Left)
+            Dim larghezza = Trova(Of Control)(p, "lblDescrizione").Width, barra = Trova(Of ProgressBar)(p, "pbProgress")
+            p.Progress_Visible = True
+            Assert.True(barra.Visible)
+            Assert.Equal(CInt(larghezza * 0.2), barra.Width)
+            p.Progress_Increment()
+            Assert.Equal(1, barra.Value)
         End Using
     End Sub
 
