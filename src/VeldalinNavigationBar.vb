@@ -20,8 +20,9 @@ Public Class VeldalinNavigationBar
             .IncludeTextInFullPath = False
 
             With .Locations.Add("Desktop")
-                ' The lowercased short path " desktop" is matched in InitializeLocations and
-                ' Value, so this text must change together with those Case labels.
+                ' The lowercased first part " desktop" of a short path is matched in
+                ' InitializeLocations and Value, so this text must change together with those
+                ' Case labels.
                 .Text = " Desktop"
                 .DisplayText = "Desktop"
                 .Settings.Appearance.Image = My.Resources.desktop
@@ -53,10 +54,10 @@ Public Class VeldalinNavigationBar
         Dim drive As IO.DriveInfo
 
         ' "mycomputer" does nothing here and falls through to the drive listing below.
-        Select Case fullpath.ToLower
+        Select Case fullpath.ToLower.Split("\"c)(0)
             Case "mycomputer"
             Case " desktop"
-                fullpath = My.Computer.FileSystem.SpecialDirectories.Desktop
+                fullpath = My.Computer.FileSystem.SpecialDirectories.Desktop & fullpath.Substring(8)
         End Select
 
         If IO.Directory.Exists(fullpath) Then
@@ -118,11 +119,11 @@ Public Class VeldalinNavigationBar
     Public ReadOnly Property Value() As String
         Get
             Dim fullpath As String = SelectedLocation.GetFullPath(Infragistics.Win.Misc.FullPathFormat.Short)
-            Select Case fullpath.ToLower
+            Select Case fullpath.ToLower.Split("\"c)(0)
                 Case "mycomputer"
                     Return String.Empty
                 Case " desktop"
-                    fullpath = My.Computer.FileSystem.SpecialDirectories.Desktop
+                    fullpath = My.Computer.FileSystem.SpecialDirectories.Desktop & fullpath.Substring(8)
             End Select
 
             If Not IO.Directory.Exists(fullpath) Then

@@ -210,6 +210,10 @@ Public Class ControlsTests
             Trova(Of Button)(nb, "btnAggiorna").PerformClick()
             Assert.Equal(dir & "\", nb.Value)
             Assert.Equal({"Documenti", "Fatture"}, nb.SelectedLocation.Locations.Select(Function(l) l.Text).OrderBy(Function(x) x))
+            Directory.CreateDirectory(Path.Combine(dir, "Documenti", "2026", "Gennaio"))
+            Assert.NotNull(ConDialogo("OK", Function() nb.NavigateTo(" Desktop\Documenti\2026", True)))
+            Assert.Equal({"Gennaio"}, nb.SelectedLocation.Locations.Select(Function(l) l.Text))
+            Assert.Equal(dir & "\Documenti\2026\", nb.Value)
         End Using
         Directory.Delete(dir, True)
     End Sub
