@@ -335,6 +335,7 @@ Public Class ControlsTests
 
     <Fact>
     Public Sub CodiceFiscaleOPartitaIVA()
+        Applicazioni.SetCultureInfo_ITA()
         Dim v As New UltraValidator
         Dim m As New VeldalinMaskedEdit With {.Name = "cfpi", .Validator = v}
         m.Tipo = VeldalinMaskedEdit.typeText.CodiceFiscalePartitaIVA

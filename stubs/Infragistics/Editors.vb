@@ -262,8 +262,8 @@ Namespace Infragistics.Win.UltraWinMaskedEdit
 
     ''' <summary>
     ''' A masked editor on a MaskedTextBox. InputMask takes the library's mask characters (9 digit, ? letter,
-    ''' a letter or digit, &gt; upper case, dd/MM/yyyy a date); Text gives the literals and the characters typed
-    ''' (no prompts), the accessible Value the whole display with its prompt characters.
+    ''' a letter or digit, &gt; upper case, dd/MM/yyyy a date, . itself in any culture); Text gives the literals
+    ''' and the characters typed (no prompts), the accessible Value the whole display with its prompt characters.
     ''' </summary>
     Public Class UltraMaskedEdit
         Inherits MaskedTextBox
@@ -286,7 +286,7 @@ Namespace Infragistics.Win.UltraWinMaskedEdit
             End Get
             Set(value As String)
                 _inputMask = value
-                Dim m As String = value.Replace("dd", "00").Replace("MM", "00").Replace("yyyy", "0000").Replace("9", "0").Replace("?", "L").Replace("a", "A")
+                Dim m As String = value.Replace("dd", "00").Replace("MM", "00").Replace("yyyy", "0000").Replace("9", "0").Replace("?", "L").Replace("a", "A").Replace(".", "\.")
                 If Mask <> m Then Mask = m ' Mono clears the text on any Mask set, even to the same mask
             End Set
         End Property
