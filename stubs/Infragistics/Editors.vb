@@ -329,7 +329,13 @@ Namespace Infragistics.Win.UltraWinMaskedEdit
                 If h IsNot Nothing Then h(Me, e)
                 If e.Handled Then Return
             End If
-            MyBase.OnKeyPress(e)
+            ' The base then compares the new display with Text: it must see its own, or a filled mask keeps its last prompt.
+            _setting = True
+            Try
+                MyBase.OnKeyPress(e)
+            Finally
+                _setting = False
+            End Try
         End Sub
         Protected Overrides Function CreateAccessibilityInstance() As AccessibleObject
             Return New DisplayAccessibleObject(Me)
