@@ -90,7 +90,7 @@ Namespace Infragistics.Win.Misc
     End Class
 
     Public Class UltraGroupBox
-        Inherits Panel
+        Inherits GroupBox
         Implements ISupportInitialize
         Private WithEvents _content As New Appearance
         Public Property StyleSetName As String = ""
