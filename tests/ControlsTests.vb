@@ -129,6 +129,7 @@ Public Class ControlsTests
 
     <Fact>
     Public Sub ValidazioniDelControllo()
+        InfragisticsCustomize.CustomizeStrings()
         Dim v As New UltraValidator
         Dim nome As New Infragistics.Win.UltraWinEditors.UltraTextEditor With {.Name = "nome"}
         v.GetValidationSettings(nome).IsRequired = True
@@ -301,7 +302,12 @@ Public Class ControlsTests
         cb.Items.Add(1, "Uno") : cb.Items.Add(2, "Due")
         Dim lettere As New Infragistics.Win.UltraWinEditors.UltraComboEditor
         lettere.Items.Add("A", "Alfa") : lettere.Items.Add("B", "Beta")
-        Using f = Mostra(cb, lettere)
+        Dim v As New UltraValidator
+        Dim anni As New Infragistics.Win.UltraWinEditors.UltraTextEditor With {.Text = "dieci"}
+        v.GetValidationSettings(anni).DataType = GetType(Integer)
+        Using f = Mostra(cb, lettere, anni)
+            Assert.False(v.Validate().IsValid)
+            Assert.Equal("Il valore 'dieci' non può essere convertito in 'Int32'.", v.GetNotificationText(anni))
             Assert.True(InfragisticsCustomize.SelezionaCombo(cb, 2.0))
             Assert.Equal("Due", cb.Text)
             Assert.False(InfragisticsCustomize.SelezionaCombo(cb, 5.0))

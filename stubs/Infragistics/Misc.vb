@@ -299,8 +299,18 @@ Namespace Infragistics.Win.Misc
                 Return Nothing
             End If
             If status = ValidationStatus.Ok Then status = ValidationStatus.ConditionFailed
+            ' Without a text of its own the control shows the customized default for its status, else an English one.
             Dim text As String = s.NotificationSettings.Text
-            If String.IsNullOrEmpty(text) Then text = If(status = ValidationStatus.RequiredFieldVoid, "Il valore non può essere vuoto", "Il valore non è valido")
+            If String.IsNullOrEmpty(text) Then
+                Select Case status
+                    Case ValidationStatus.RequiredFieldVoid
+                        text = If(Resources.Customizer.GetCustomizedString("NotificationSettings_DefaultText_RequiredValueMissing"), "A value is required")
+                    Case ValidationStatus.DataConversionFailed
+                        text = String.Format(If(Resources.Customizer.GetCustomizedString("NotificationSettings_DefaultText_ConversionFailure"), "The value '{0}' cannot be converted to '{1}'."), value, s.DataType.Name)
+                    Case Else
+                        text = String.Format(If(Resources.Customizer.GetCustomizedString("NotificationSettings_DefaultText"), "The value '{0}' is not valid"), value)
+                End Select
+            End If
             _errors.SetError(c, text)
             Return New ValidationError With {.Control = c, .ValidationSettings = s, .Status = status, .Value = value}
         End Function
