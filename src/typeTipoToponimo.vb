@@ -23,6 +23,7 @@ Public Class typeTipoToponimo
     ''' </summary>
     Public ReadOnly Property DataTable() As System.Data.DataTable
         Get
+            If IsNothing(dt) Then Return Nothing
             Return dt.Copy
         End Get
     End Property

@@ -6,8 +6,8 @@ Public Class CryptoZipTests
         Dim t3 = Crypto.CodificaSimmetrica("Testo segreto", "chiave")
         Assert.NotEqual("Testo segreto", t3)
         Assert.Equal("Testo segreto", Crypto.DecodificaSimmetrica(t3, "chiave"))
-        Dim d = Crypto.CodificaSimmetrica("Testo segreto", "chiave", Crypto.TypeSymmetric.DES)
-        Assert.Equal("Testo segreto", Crypto.DecodificaSimmetrica(d, "chiave", Crypto.TypeSymmetric.DES))
+        Dim d = Crypto.CodificaSimmetrica("Città già pagata", "chiave", Crypto.TypeSymmetric.DES)
+        Assert.Equal("Città già pagata", Crypto.DecodificaSimmetrica(d, "chiave", Crypto.TypeSymmetric.DES))
         Assert.Equal("Perché sì", Crypto.DecodificaMELLAVO(Crypto.CodificaMELLAVO("Perché sì")))
         Assert.Equal("900150983cd24fb0d6963f7d28e17f72", Crypto.GenMD5Hash("abc", True, Crypto.TextEncoding.UTF8))
     End Sub
@@ -15,7 +15,10 @@ Public Class CryptoZipTests
     <Fact>
     Public Sub AsimmetricaAndataERitorno()
         Dim cif = Crypto.CodificaAsimmetricaToString("Testo riservato", "SyveRenTest", False, Crypto.TypeASymmetric.RSA)
+        Dim altro = Crypto.CodificaAsimmetricaToString("Altro testo", "SyveRenTest", False, Crypto.TypeASymmetric.RSA)
         Assert.Equal("Testo riservato", Crypto.DecodificaAsimmetricaToString(cif, "SyveRenTest", False, Crypto.TypeASymmetric.RSA))
+        ' The key stays in its container: a second text made with it decrypts too.
+        Assert.Equal("Altro testo", Crypto.DecodificaAsimmetricaToString(altro, "SyveRenTest", False, Crypto.TypeASymmetric.RSA))
     End Sub
 
     <Fact>

@@ -200,6 +200,14 @@ Public Class DatabaseTests
             Dim regioni As New ICondition_Combo(cbo)
             Assert.True(regioni.Matches(7, Nothing))
             Assert.False(regioni.Matches(0, Nothing))
+            Dim codici As New DataTable
+            codici.Columns.Add("Codice", GetType(Long))
+            codici.Rows.Add(10L)
+            cbo.DataSource = codici
+            cbo.DataBind()
+            cbo.ValueMember = "Codice"
+            Assert.True(regioni.Matches(10L, Nothing))
+            Assert.False(regioni.Matches(30L, Nothing))
 
             editor.Items.Add("F", "Femmina")
             Dim perEditor As ICondition_Combo = New ICondition_Combo(editor).Clone

@@ -191,7 +191,7 @@ Public Module _Crypto
 				des.Key = desKey
 				des.Mode = CipherMode.ECB
 
-				Dim dataToEncrypt As Byte() = Encoding.ASCII.GetBytes(stringToEncrypt)
+				Dim dataToEncrypt As Byte() = Encoding.UTF8.GetBytes(stringToEncrypt)
 
 				Return Convert.ToBase64String(des.CreateEncryptor().TransformFinalBlock(dataToEncrypt, 0, dataToEncrypt.Length))
 
@@ -202,7 +202,7 @@ Public Module _Crypto
 				tripleDes.Key = MD5Hash(key)
 				tripleDes.Mode = CipherMode.ECB
 
-				Dim dataToEncrypt As Byte() = Encoding.ASCII.GetBytes(stringToEncrypt)
+				Dim dataToEncrypt As Byte() = Encoding.UTF8.GetBytes(stringToEncrypt)
 
 				Return Convert.ToBase64String(tripleDes.CreateEncryptor().TransformFinalBlock(dataToEncrypt, 0, dataToEncrypt.Length))
 
@@ -217,7 +217,7 @@ Public Module _Crypto
 	''' <param name="encryptedString"></param>
 	''' <param name="key"></param>
 	''' <param name="tipo">DES o Tripled (obbligatoria selezione)</param>
-	''' <returns>stringa (ASCII) decodificata</returns>
+	''' <returns>stringa decodificata (testo in UTF-8)</returns>
 	''' <remarks></remarks>
 	Public Function DecodificaSimmetrica(ByVal encryptedString As String, ByVal key As String, Optional ByVal tipo As TypeSymmetric = TypeSymmetric.TripleDES) As String
 		Select Case tipo
@@ -233,7 +233,7 @@ Public Module _Crypto
 
 				Dim dataToDecrypt As Byte() = Convert.FromBase64String(encryptedString)
 
-				Return Encoding.ASCII.GetString(des.CreateDecryptor().TransformFinalBlock(dataToDecrypt, 0, dataToDecrypt.Length))
+				Return Encoding.UTF8.GetString(des.CreateDecryptor().TransformFinalBlock(dataToDecrypt, 0, dataToDecrypt.Length))
 
 			Case TypeSymmetric.TripleDES
 
@@ -243,7 +243,7 @@ Public Module _Crypto
 				tripleDes.Mode = CipherMode.ECB
 
 				Dim dataToDecrypt As Byte() = Convert.FromBase64String(encryptedString)
-				Return Encoding.ASCII.GetString(tripleDes.CreateDecryptor().TransformFinalBlock(dataToDecrypt, 0, dataToDecrypt.Length))
+				Return Encoding.UTF8.GetString(tripleDes.CreateDecryptor().TransformFinalBlock(dataToDecrypt, 0, dataToDecrypt.Length))
 
 		End Select
 
@@ -313,6 +313,7 @@ Public Module _Crypto
 
 		Dim parameters As CspParameters = New CspParameters(tipo)
 		parameters.KeyContainerName = chiave
+		parameters.Flags = CspProviderFlags.UseMachineKeyStore
 
 		Dim RSA As New RSACryptoServiceProvider(2048, parameters)
 
@@ -378,10 +379,11 @@ Public Module _Crypto
 
 		Dim parameters As CspParameters = New CspParameters(tipo)
 		parameters.KeyContainerName = chiave
+		parameters.Flags = CspProviderFlags.UseMachineKeyStore
 
 		Dim RSA As New RSACryptoServiceProvider(parameters)
 		Plain = RSA.Decrypt(cipherText, padding)
-		RSA.PersistKeyInCsp = False
+		RSA.PersistKeyInCsp = True
 		RSA.Clear()
 
 		Return Plain

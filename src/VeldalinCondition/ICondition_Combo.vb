@@ -89,8 +89,8 @@ Namespace VeldalinCondition
 							stringaCondizione = _combo.ValueMember & " = '" & _Databases.SqlInjection(value) & "'"
 						Case GetType(Date).ToString
 							stringaCondizione = _combo.ValueMember & " = '" & Format(CDate(value), "dd/MM/yyyy HH:mm") & "'"
-						Case GetType(Int32).ToString, GetType(Double).ToString, GetType(Boolean).ToString
-							stringaCondizione = _combo.ValueMember & " = " & value
+						Case GetType(Int16).ToString, GetType(Int32).ToString, GetType(Int64).ToString, GetType(Byte).ToString, GetType(Decimal).ToString, GetType(Single).ToString, GetType(Double).ToString, GetType(Boolean).ToString
+							stringaCondizione = _combo.ValueMember & " = " & Convert.ToString(value, Globalization.CultureInfo.InvariantCulture)
 					End Select
 					Return CBool(tbl.Compute("Count(" & _combo.ValueMember & ")", stringaCondizione))
 				Case typeCondition.ComboEditor
