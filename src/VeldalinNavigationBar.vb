@@ -67,7 +67,12 @@ Public Class VeldalinNavigationBar
                 fullpath &= "\"
             End If
             Dim directoryInfo As New IO.DirectoryInfo(fullpath)
-            directories = directoryInfo.GetDirectories()
+            ' A folder the user may not read lists no sub-folders.
+            Try
+                directories = directoryInfo.GetDirectories()
+            Catch ex As UnauthorizedAccessException
+                directories = New IO.DirectoryInfo() {}
+            End Try
             For Each directory In directories
                 ' The key is the full folder path and the text is the folder name.
                 With e.ParentLocation.Locations.Add(directory.FullName, directory.Name)

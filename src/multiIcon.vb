@@ -63,8 +63,8 @@ Public Class multiIcon
 
 	''' <summary>
 	''' Parses a whole icon file held in memory: a 6-byte header, then one 16-byte directory entry
-	''' per image. Entries whose stored width and height are both zero are dropped and the header
-	''' count is lowered, so Count keeps matching the image list.
+	''' per image. A stored width or height of zero means 256, so every entry, 256x256 included,
+	''' is kept and Count keeps matching the image list.
 	''' </summary>
 	Private Sub Initialize(ByVal _icoStream As MemoryStream)
 		_icoStream.Seek(0, SeekOrigin.Begin)
@@ -111,7 +111,7 @@ Public Class multiIcon
 		Get
 			Dim fnd As iconEntry = Nothing
 			For i As Int32 = 0 To _header.Count - 1
-				Dim iconSize As Size = _icons(i).Icon.Size
+				Dim iconSize As Size = _icons(i).Size
 				If iconSize.ToString = size.ToString OrElse ((tipo = typeFind.LessThanOrEqualsTo AndAlso (iconSize.Width <= size.Width AndAlso iconSize.Height <= size.Height)) OrElse (tipo = typeFind.GreaterThanOrEqualsTo AndAlso (iconSize.Width >= size.Width AndAlso iconSize.Height >= size.Height))) Then
 					fnd = _icons(i)
 				End If
@@ -195,8 +195,9 @@ Public Class multiIcon
 			' Entries and image data are written in the same list order, so each running offset
 			' points at its own data block.
 			For Each item As iconEntry In _icons
-				.Write(Byte.Parse(item.Size.Width))
-				.Write(Byte.Parse(item.Size.Height))
+				' 256 is stored as 0.
+				.Write(CByte(item.Size.Width Mod 256))
+				.Write(CByte(item.Size.Height Mod 256))
 				.Write(Byte.Parse(item.ColorCount))
 				.Write(Byte.Parse(item.Reserved))
 				.Write(Int16.Parse(item.Planes))
@@ -309,7 +310,7 @@ Public Class multiIcon
 
 		Public ReadOnly Property Size() As Size
 			Get
-				Return New Size(_width, _height)
+				Return New Size(If(_width = 0, 256, _width), If(_height = 0, 256, _height))
 			End Get
 		End Property
 		Public ReadOnly Property ColorCount() As Byte

@@ -130,6 +130,7 @@ Public Class myForm
 
         ' In design mode the overlay is never created, so the state is left unchanged there.
         If Not IsNothing(_pictureBox) Then
+            If Not IsNothing(_pictureBox.Image) Then _pictureBox.Image.Dispose()
             _pictureBox.Image = Nothing
             _pictureBox.Visible = False
             ChangeStato(typestato.attivo)
@@ -467,11 +468,12 @@ Public Class myForm
                 Return _buttons(index).Visible
             End Get
             Set(ByVal value As Boolean)
-                ' Every public setter here follows the same pattern. The live button changes only
-                ' while not frozen. The snapshot in _OLD is always updated so UnFreeze can restore
-                ' it. The value is forwarded to the shared taskbar only when myForms is available,
+                ' Every public setter here follows the same pattern. It acts only when the value
+                ' differs from the snapshot in _OLD, which holds the last value set. The live button
+                ' changes only while not frozen. The snapshot is always updated so UnFreeze can
+                ' restore it. The value is forwarded to the shared taskbar only when myForms is available,
                 ' this form is not the main form, and it is not frozen.
-                If Not _buttons(index).Visible = value Then
+                If Not _OLD.Button_Visible(index) = value Then
                     If Not _freezed Then _buttons(index).Visible = value
                     _OLD.Button_Visible(index) = value
 
@@ -495,7 +497,7 @@ Public Class myForm
                 Return _buttons(index).Enabled
             End Get
             Set(ByVal value As Boolean)
-                If Not _buttons(index).Enabled = value Then
+                If Not _OLD.Button_Enabled(index) = value Then
                     If Not _freezed Then _buttons(index).Enabled = value
                     _OLD.Button_Enabled(index) = value
 
@@ -515,7 +517,7 @@ Public Class myForm
                 Return _buttons(index).Tooltip
             End Get
             Set(ByVal value As String)
-                If Not _buttons(index).Tooltip = value Then
+                If Not _OLD.Button_Tooltip(index) = value Then
                     If Not _freezed Then _buttons(index).Tooltip = value
                     _OLD.Button_Tooltip(index) = value
 
@@ -550,6 +552,7 @@ Public Class myForm
         End Property
 
         Public Sub provaJumpList()
+            If IsNothing(_jumplist) Then _jumplist = JumpList.CreateJumpList()
             _jumplist.ClearAllUserTasks()
 
             If myForms.isAvailable AndAlso Not myForms.MainForm.Handle = _parent.Handle AndAlso Not _freezed Then
@@ -682,14 +685,19 @@ Public Class myForm
         End Sub
 
         ''' <summary>
-        ''' UnFreeze replays the snapshot onto the shared taskbar. When the progress is hidden, the
-        ''' maximum is reset to PROGRESSBAR_MAX, with value 0 and no progress shown.
+        ''' UnFreeze replays the snapshot onto this form's buttons and the shared taskbar. When the
+        ''' progress is hidden, the maximum is reset to PROGRESSBAR_MAX, with value 0 and no progress
+        ''' shown.
         ''' </summary>
         Friend Sub UnFreeze()
 
             _freezed = False
 
             For Each x As typeButton In [Enum].GetValues(GetType(typeButton))
+                Button_Visible(x, True) = _OLD.Button_Visible(x)
+                Button_Enabled(x, True) = _OLD.Button_Enabled(x)
+                Button_ToolTip(x, True) = _OLD.Button_Tooltip(x)
+                Button_Icon(x, True) = _OLD.Button_Icon(x)
                 VeldalinTaskbar.Button.Visible(x) = _OLD.Button_Visible(x)
                 VeldalinTaskbar.Button.Enabled(x) = _OLD.Button_Enabled(x)
                 VeldalinTaskbar.Button.ToolTip(x) = _OLD.Button_Tooltip(x)

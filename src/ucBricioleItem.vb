@@ -33,6 +33,7 @@ Public Class ucBricioleItem
         If text.Length > 0 Then
             lblText.Text = text
         Else
+            lblText.Text = String.Empty
             lblText.Visible = False
         End If
 
@@ -111,11 +112,13 @@ Public Class ucBricioleItem
     Private Sub RefreshDim()
         Dim largh As Integer = 0
 
-        If lblImage.Visible Then
+        ' The labels show exactly when they hold an image or text. Their Visible would read False
+        ' while the item sits in a hidden container, so the content is tested instead.
+        If Not IsNothing(lblImage.Image) Then
             largh = lblImage.Width
         End If
 
-        If lblText.Visible Then
+        If lblText.Text.Length > 0 Then
             ' An empty Size means no constraint, so this is the single-line text width. Example: a
             ' 16-pixel image plus 60 pixels of text gives 76.
             largh += lblText.GetPreferredSize(New Size()).Width

@@ -347,10 +347,6 @@ Public Class ucPulsantiera
 
         If key.Length = 0 Then Throw New Exception("Specificare un nome per il pulsante che si sta aggiungendo")
         If Array.IndexOf(_buttons, key) >= 0 Then Throw New Exception("Specificare un ALTRO nome per il pulsante che si sta aggiungendo")
-        ' The array grows by one per button, keeping insertion order, which RefreshButtonPosition
-        ' uses for layout.
-        ReDim Preserve _buttons(_buttons.Length)
-        _buttons(_buttons.Length - 1) = key
 
         If text.Length = 0 Then Throw New Exception("Specificare un testo per il pulsante che si sta aggiungendo")
 
@@ -392,6 +388,10 @@ Public Class ucPulsantiera
             btnNew.Location = pos
         End If
 
+        ' The array grows by one per button, keeping insertion order, which RefreshButtonPosition
+        ' uses for layout. The key is kept only once its button is in gbPulsanti.
+        ReDim Preserve _buttons(_buttons.Length)
+        _buttons(_buttons.Length - 1) = key
         Me.gbPulsanti.Controls.Add(btnNew)
         ' Custom buttons report through the Clicked event, carrying their key. Save and Close
         ' raise their own argument-less events instead.
@@ -426,7 +426,7 @@ Public Class ucPulsantiera
         ' and Strikeout are distinct bits and Regular is 0, so the sum equals an Or. A
         ' DefaultableBoolean of Default counts as off.
         If Not IsNothing(data) AndAlso data.HasFontData Then
-            _font = New Font(CType(IIf(IsNothing(data.FontData.Name), Me.Font.FontFamily, New FontFamily(data.FontData.Name)), FontFamily), _
+            _font = New Font(If(IsNothing(data.FontData.Name), Me.Font.FontFamily, New FontFamily(data.FontData.Name)), _
                                                    CType(IIf(data.FontData.SizeInPoints = 0, Me.Font.Size, data.FontData.SizeInPoints), Single), _
                                                    CType(IIf(data.FontData.Bold = Infragistics.Win.DefaultableBoolean.True, FontStyle.Bold, FontStyle.Regular) + _
                                                          IIf(data.FontData.Italic = Infragistics.Win.DefaultableBoolean.True, FontStyle.Italic, FontStyle.Regular) + _

@@ -257,6 +257,10 @@ Public Class ControlsTests
             b.Remove("crumb2")
             Assert.Equal(c1.Right, c3.Left)
             Assert.Equal("Fatture", b.Crumb(1).Text)
+            ' A crumb renamed while its bar is hidden still takes the width of its text.
+            b.Visible = False
+            c3.Text = "Fatture dell'anno in corso"
+            Assert.True(c3.Width > 100, c3.Width.ToString)
         End Using
     End Sub
 
@@ -269,6 +273,9 @@ Public Class ControlsTests
         Using f = Mostra(p)
             p.AddButton("btnStampa", "Stampa")
             p.AddButton("btnNuovo", "Nuovo", Infragistics.Win.HAlign.Right)
+            ' A button refused for its blank text leaves no key behind.
+            Assert.ThrowsAny(Of Exception)(Sub() p.AddButton("btnVuoto", " "))
+            Assert.False(p.ButtonExists("btnVuoto"))
             Dim stampa = Trova(Of Button)(p, "btnStampa"), nuovo = Trova(Of Button)(p, "btnNuovo"), salva = Trova(Of Button)(p, "btnSalva")
             Assert.True(p.ButtonExists("btnStampa"))
             Assert.Equal(New Point(8, 5), stampa.Location)
@@ -282,6 +289,13 @@ Public Class ControlsTests
             p.ResetSalva()
             Assert.Equal(New Size(82, 22), salva.Size)
             Assert.Equal("Salva", salva.Text)
+            ' An appearance that sets the style but no font name measures with the control's font.
+            With CType(salva, Infragistics.Win.Misc.UltraButton)
+                .StyleSetName = ""
+                .Appearance.FontData.Bold = Infragistics.Win.DefaultableBoolean.True
+            End With
+            p.btnSalva_Text = "Salva e chiudi la scheda"
+            Assert.True(salva.Width > 82)
             p.Descrizione = "Pronto"
             Assert.True(p.DescrizioneIsVisible)
             Assert.Equal(stampa.Right + 8, Trova(Of Control)(p, "lblDescrizione").Left)
@@ -316,6 +330,13 @@ Public Class ControlsTests
             Assert.Equal(-1, cb.SelectedIndex)
             Assert.True(InfragisticsCustomize.SelezionaCombo(lettere, "B"))
             Assert.Equal("Beta", lettere.Text)
+            Using griglia As New Infragistics.Win.UltraWinGrid.UltraCombo
+                Dim dt As New DataTable
+                dt.Columns.Add("Codice") : dt.Rows.Add("A") : dt.Rows.Add("B")
+                griglia.DataSource = dt : griglia.DataBind() : griglia.ValueMember = "Codice"
+                Assert.True(InfragisticsCustomize.SelezionaCombo(griglia, "Codice", "B"))
+                Assert.Equal("B", griglia.Value)
+            End Using
         End Using
     End Sub
 

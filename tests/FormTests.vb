@@ -54,10 +54,19 @@ Public Class FormTests
             Assert.False(pulsanti(2).Visible)
             figlia.Taskbar.Button_Visible(SyveRen.myForm.myFormTaskbar.typeButton.primo) = True
             Assert.True(pulsanti(0).Visible)
+            ' A form covered by a third one keeps what it is told meanwhile, and takes it back.
+            Dim nipote As New SyveRen.myForm
+            nipote.Show()
+            figlia.Taskbar.Button_Visible(SyveRen.myForm.myFormTaskbar.typeButton.quarto) = True
+            nipote.Close()
+            Assert.True(pulsanti(3).Visible)
+            figlia.Taskbar.Button_Visible(SyveRen.myForm.myFormTaskbar.typeButton.quarto) = False
+            Assert.False(pulsanti(3).Visible)
             figlia.Close()
             Assert.True(pulsanti(2).Visible)
             Assert.False(pulsanti(0).Visible)
             Assert.Equal("Cerca", pulsanti(2).Tooltip)
+            principale.Taskbar.provaJumpList()
 
             principale.Taskbar.Progress_Visible = True
             principale.Taskbar.Progress_Value = 40
@@ -105,6 +114,10 @@ Public Class FormTests
             Assert.Empty(figli.OfType(Of Infragistics.Win.FormattedLinkLabel.TextSectionUIElement))
             filtro.UserName(utb) = "luigi"
             Assert.Equal("luigi", utb.UIElement.ChildElements.OfType(Of UltraToolBarManagerMDI.DeliverTextUIElement).Single(Function(x) x.Key = "utente").Text)
+            ' Without a logo the titles start at the form's margin.
+            filtro.Logo(utb) = Nothing
+            Assert.Empty(utb.UIElement.ChildElements.OfType(Of UltraToolBarManagerMDI.DeliverImageUIElement))
+            Assert.Equal(12, utb.UIElement.ChildElements.OfType(Of UltraToolBarManagerMDI.DeliverTextUIElement).Single(Function(x) x.Key = "titolo1").Rect.X)
 
             utb.CreationFilter = New UltraToolBarManagerForm(logo)
             utb.EndUpdate()

@@ -10,7 +10,7 @@ Public Class IconXmlTests
         Dim offset = 6 + 16 * sizes.Length
         For Each s In sizes
             Dim len = 40 + s * s * 4 + ((s + 31) \ 32) * 4 * s
-            bw.Write(CByte(s)) : bw.Write(CByte(s)) : bw.Write(CShort(0))
+            bw.Write(CByte(s Mod 256)) : bw.Write(CByte(s Mod 256)) : bw.Write(CShort(0))
             bw.Write(CShort(1)) : bw.Write(CShort(32)) : bw.Write(len) : bw.Write(offset)
             offset += len
         Next
@@ -28,9 +28,10 @@ Public Class IconXmlTests
         Dim dir = Path.Combine(Path.GetTempPath(), "syveren_ico_" & Guid.NewGuid.ToString("N"))
         Directory.CreateDirectory(dir)
         Dim f = Path.Combine(dir, "a.ico")
-        File.WriteAllBytes(f, IcoBytes(16, 32))
+        File.WriteAllBytes(f, IcoBytes(16, 32, 256))
         Dim mi As New multiIcon(f)
-        Assert.Equal(2, mi.Header.Count)
+        Assert.Equal(3, mi.Header.Count)
+        Assert.Equal(New Size(256, 256), mi(2).Size)
         Assert.Equal(New Size(32, 32), mi(New Size(32, 32)).Size)
         Assert.Null(mi(New Size(24, 24)))
         Assert.Equal(New Size(16, 16), mi(New Size(24, 24), multiIcon.typeFind.LessThanOrEqualsTo).Size)
@@ -39,9 +40,10 @@ Public Class IconXmlTests
         Dim f2 = Path.Combine(dir, "b.ico")
         mi.Salva(f2)
         Dim back As New multiIcon(f2)
-        Assert.Equal(2, back.Header.Count)
+        Assert.Equal(3, back.Header.Count)
         Assert.Equal(New Size(32, 32), back(0).Size)
-        Assert.Equal(New Size(48, 48), back(1).Icon.Size)
+        Assert.Equal(New Size(256, 256), back(New Size(256, 256)).Size)
+        Assert.Equal(New Size(48, 48), back(2).Icon.Size)
         Directory.Delete(dir, True)
     End Sub
 

@@ -164,9 +164,8 @@ Namespace InfragisticsCustomize
                     If Not IsNothing(_titolo1) AndAlso _titolo1.Text.Length > 0 Then
                         rettangolo = New System.Drawing.Rectangle
                         ' Titles start right of the logo: 8 px margin, logo width, 4 px gap, so a
-                        ' 32 px logo gives X = 44. This reads _image.Width, so a title needs a
-                        ' logo set.
-                        rettangolo.X = 8 + _image.Width + 4 '8 => bordo del form nei confronti del logo
+                        ' 32 px logo gives X = 44, and no logo gives X = 12.
+                        rettangolo.X = 8 + If(IsNothing(_image), 0, _image.Width) + 4 '8 => bordo del form nei confronti del logo
                         ' Line one covers Y 4 to 24 and line two Y 27 to 47, leaving a 3 px gap.
                         rettangolo.Y = 4
                         ' The style is the sum of two flags: Bold (1) plus Italic (2) gives 3,
@@ -178,7 +177,7 @@ Namespace InfragisticsCustomize
                     CancellaDeliverUIElement(parent.Parent, "titolo2")
                     If Not IsNothing(_titolo2) AndAlso _titolo2.Text.Length > 0 Then
                         rettangolo = New System.Drawing.Rectangle
-                        rettangolo.X = 8 + _image.Width + 4 '8 => bordo del form nei confronti del logo
+                        rettangolo.X = 8 + If(IsNothing(_image), 0, _image.Width) + 4 '8 => bordo del form nei confronti del logo
                         rettangolo.Y = 27
                         Dim grandezza As System.Drawing.SizeF = SyveRen.Stringhe._Stringhe.MeasureString(_titolo2.Text, New Font(_titolo2.FontData.Name, _titolo2.FontData.SizeInPoints, IIf(_titolo2.FontData.Bold = DefaultableBoolean.True, FontStyle.Bold, FontStyle.Regular) + IIf(_titolo2.FontData.Italic = DefaultableBoolean.True, FontStyle.Italic, FontStyle.Regular), GraphicsUnit.Point))
                         rettangolo.Width = CInt(Math.Ceiling(grandezza.Width))

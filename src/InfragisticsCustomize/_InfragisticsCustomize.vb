@@ -269,9 +269,10 @@ Namespace InfragisticsCustomize
                 While xRowEnum.MoveNext
                     xRow = xRowEnum.Current
                     ' The cell value goes through Assegna with "" before the text comparison. Only
-                    ' the first matching row is marked selected.
+                    ' the first matching row is marked selected and becomes the combo's row.
                     If Assegna(xRow.Cells(ColumnName).Value, "") = xValore Then
                         xRow.Selected = True
+                        xCombo.SelectedRow = xRow
                         Return True
                     End If
                 End While

@@ -170,18 +170,8 @@ Namespace Infragistics.Win.UltraWinGrid
                 Return _combo.Rows.IndexOf(Me)
             End Get
         End Property
+        ''' <summary>The row's own selection mark in the drop-down; the combo's SelectedRow is apart from it.</summary>
         Public Property Selected As Boolean
-            Get
-                Return _combo.SelectedRow Is Me
-            End Get
-            Set(value As Boolean)
-                If value Then
-                    _combo.SelectedRow = Me
-                ElseIf Selected Then
-                    _combo.SelectedRow = Nothing
-                End If
-            End Set
-        End Property
         Public Overrides Function ToString() As String
             Return _combo.DisplayText(Me)
         End Function

@@ -86,6 +86,10 @@ Namespace Microsoft.WindowsAPICodePack.Taskbar
     Public Class JumpList
         Public ReadOnly Property UserTasks As New List(Of Object)
 
+        Public Shared Function CreateJumpList() As JumpList
+            Return New JumpList
+        End Function
+
         Public Sub ClearAllUserTasks()
             UserTasks.Clear()
         End Sub
