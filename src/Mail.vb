@@ -38,10 +38,10 @@ Public Class Mail
         recipientString &= emailDestinatario
       Next
 
-      ' UrlPathEncode turns spaces into %20, so "Ordine 12" becomes "Ordine%2012". An empty result
-      ' leaves the parameter out.
-      oggetto = HttpUtility.UrlPathEncode(oggetto.Trim)
-      testo = HttpUtility.UrlPathEncode(testo.Trim)
+      ' EscapeDataString turns spaces into %20 and &, # and ? into %26, %23 and %3F, so "Ordine 12"
+      ' becomes "Ordine%2012". An empty result leaves the parameter out.
+      oggetto = Uri.EscapeDataString(oggetto.Trim)
+      testo = Uri.EscapeDataString(testo.Trim)
       Dim emailString As String = PARAM_MAILTO & recipientString
       If (oggetto.Length > 0) Then
         emailString &= IIf(emailString.Contains("?"), "&", "?")
@@ -156,8 +156,8 @@ Public Class Mail
 
     ' The fields are overwritten with their encoded form, so after this call Oggetto and Testo
     ' return the encoded text.
-    _oggetto = HttpUtility.UrlPathEncode(_oggetto.Trim)
-    _testo = HttpUtility.UrlPathEncode(_testo.Trim)
+    _oggetto = Uri.EscapeDataString(_oggetto.Trim)
+    _testo = Uri.EscapeDataString(_testo.Trim)
 
     'Preparo url
     Dim emailString As String = PARAM_MAILTO & toAddresses

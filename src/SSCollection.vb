@@ -92,9 +92,11 @@ Public Class SSCollection
 	End Function
 	Public Function ModifyKey(ByVal sOld As String, ByVal sNew As String) As Boolean
 		Dim index As Integer = Key(sOld)
+		' As in Add, keys are stored trimmed and a blank key is refused.
+		sNew = sNew.Trim
 
 		If Count() > 0 AndAlso index >= 0 Then
-			If Key(sNew) < 0 Then
+			If sNew.Length > 0 AndAlso Key(sNew) < 0 Then
 				m_Key(index) = sNew
 				Return True
 			End If
@@ -103,14 +105,15 @@ Public Class SSCollection
 		Return False
 	End Function
 	Public Function ModifyKey(ByVal index As Integer, ByVal sNew As String) As Boolean
-		If Count() = 0 OrElse index < 0 OrElse index >= Count() OrElse Key(sNew) >= 0 Then
+		sNew = sNew.Trim
+		If Count() = 0 OrElse index < 0 OrElse index >= Count() OrElse sNew.Length = 0 OrElse Key(sNew) >= 0 Then
 			Return False
 		End If
 
 		m_Key(index) = sNew
 		Return True
 	End Function
-	Public Function ModifyValue(ByVal sKey As String, ByVal oNewValue As String) As Boolean
+	Public Function ModifyValue(ByVal sKey As String, ByVal oNewValue As Object) As Boolean
 		Dim index As Integer = Key(sKey)
 
 		If index >= 0 Then
@@ -120,7 +123,7 @@ Public Class SSCollection
 
 		Return False
 	End Function
-	Public Function ModifyValue(ByVal index As Integer, ByVal oNewValue As String) As Boolean
+	Public Function ModifyValue(ByVal index As Integer, ByVal oNewValue As Object) As Boolean
 		If Count() = 0 OrElse index < 0 OrElse index >= Count() Then
 			Return False
 		End If
@@ -154,7 +157,8 @@ Public Class SSCollection
 	End Function
 	Public Function SortKey(Optional ByVal eDirezione As Direzione = Direzione.Crescente) As Boolean
 
-		' Needs at least one item: when empty, m_Key is Nothing and Clone throws.
+		' An empty collection has nothing to sort (m_Key is Nothing).
+		If Count() = 0 Then Return True
 		Dim aKey() As String = CType(m_Key.Clone, String())
 		Dim aValue(Count() - 1) As Object
 		' Ordine alfabetico delle Key e dei relativi Values

@@ -278,8 +278,8 @@ Public Class clsCodiceFiscale
     cognomeCalc = CalcolaCognome(Cognome)
 
     If UCase(cognomesub) = UCase(cognomeCalc) Then
-      m_MessaggioErrore = ""
-      m_Valido = True
+      ' A matching surname gives back the code's own validity and message, as the constructor checks it.
+      m_Valido = ControllaCognomeNome() AndAlso ControllaData() AndAlso ControllaComune() AndAlso CheckCodiceControllo()
       Return True
     Else
       m_MessaggioErrore = "Cognome non congruente con il codice fiscale."

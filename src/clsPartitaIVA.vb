@@ -44,7 +44,7 @@ Public Class clsPartitaIVA
         Dim i, vS, vT, vV, x As Integer
         Dim NUM_CIFRE As Integer
         ' verifica della lunghezza del codice (11 numeri)
-        If Len(Codice) <> 11 Then
+        If Len(Codice) <> 11 OrElse Not Codice Like "###########" Then
             ControllaPartitaIVA = False
             m_Valido = False
             m_MessaggioErrore = "La Partita IVA deve essere composta da 11 cifre"

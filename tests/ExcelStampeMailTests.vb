@@ -18,6 +18,19 @@ Public Class ExcelStampeMailTests
     End Function
 
     <Fact>
+    Public Sub ApriMail_EscapesSubjectAndBody()
+        Dim m As New Mail With {.Oggetto = "Fattura 12 & 13?", .Testo = "Vedi #2"}
+        m.Destinatari.Add("mario@example.it")
+        ' This Mono cannot hand the link to a mail program, so the call may fail after encoding.
+        Try
+            m.ApriMail()
+        Catch ex As Exception
+        End Try
+        Assert.Equal("Fattura%2012%20%26%2013%3F", m.Oggetto)
+        Assert.Equal("Vedi%20%232", m.Testo)
+    End Sub
+
+    <Fact>
     Public Sub SalvaExcel_SavesWorkbookThatReadsBack()
         Dim wb As New Infragistics.Documents.Excel.Workbook
         Dim ws = wb.Worksheets.Add("Fatture")

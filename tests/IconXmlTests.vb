@@ -75,6 +75,11 @@ Public Class IconXmlTests
         Dim xslFile = Path.GetTempFileName()
         xsl.Save(xslFile)
         Assert.Equal("<lista><p>Mario</p><p>Luigi</p></lista>", XML.XSLT.MergeToString(doc, xslFile))
+        ' A stylesheet that does not compile is reported, not turned into an empty result.
+        xsl.LoadXml(xsl.OuterXml.Replace("cfg/nome", "cfg/["))
+        Assert.ThrowsAny(Of Xsl.XsltException)(Function() XML.XSLT.MergeToString(doc, xsl))
+        xsl.Save(xslFile)
+        Assert.ThrowsAny(Of Xsl.XsltException)(Function() XML.XSLT.MergeToString(doc, xslFile))
         File.Delete(xslFile)
     End Sub
 End Class

@@ -35,15 +35,15 @@ Public Module _Numeri
         Return CStr(valore)
     End Function
 
+    ' One generator for every call: generators made close together from the clock would give the
+    ' same numbers.
+    Private ReadOnly rnd As New System.Random
+
     Public Function Random() As Integer
-        ' A new generator is seeded from the clock on every call, so calls close together can
-        ' return the same number.
-        Dim rnd As New System.Random
         Random = rnd.Next
     End Function
 
     Public Function Random(min As Integer, max As Integer) As Integer
-        Dim rnd As New System.Random
         If min > max Then
             Dim x As Integer
             x = min

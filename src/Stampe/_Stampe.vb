@@ -42,7 +42,8 @@ Namespace Stampe
 
         ''' <summary>
         ''' Each height the section rejects is raised by 10 units and tried again until one is
-        ''' accepted. Zero or negative heights leave the section unchanged.
+        ''' accepted; after 3200 refusals (32000 units, over 56 cm) the section's own error is
+        ''' thrown. Zero or negative heights leave the section unchanged.
         ''' </summary>
         Public Sub ModifySectionHeight(ByRef section As CrystalDecisions.CrystalReports.Engine.Section, ByVal height As Integer)
             If height > 0 Then
@@ -57,6 +58,7 @@ Namespace Stampe
                         height += 10
                         i += 1
                         result = False
+                        If i = 3200 Then Throw
                     End Try
                 End While
             End If
@@ -101,11 +103,15 @@ Namespace Stampe
                 Dim newImg As Bitmap
                 Dim sr As New StreamReader(imagePath)
 
-                newImg = New Bitmap(sr.BaseStream)
-                LoadImage(dr, fieldName, newImg, crObject, maxWidth, maxHeight)
-                ' The stream is closed only after the bytes have been saved, because a Bitmap read
-                ' from a stream needs that stream while it is used.
-                sr.Close()
+                Try
+                    newImg = New Bitmap(sr.BaseStream)
+                    LoadImage(dr, fieldName, newImg, crObject, maxWidth, maxHeight)
+                    newImg.Dispose()
+                Finally
+                    ' The stream is closed only after the bytes have been saved, because a Bitmap
+                    ' read from a stream needs that stream while it is used.
+                    sr.Close()
+                End Try
             Else
                 ' A path that does not exist clears the field instead of throwing.
                 dr(fieldName) = Nothing

@@ -240,7 +240,9 @@ Public Module _Stringhe
     ''' clipped within that box.
     ''' </summary>
     Public Function MeasureString(ByVal text As String, ByVal font As System.Drawing.Font) As SizeF 'Misura la lunghezza della stringa con un dato carattere
-        Return Graphics.FromImage(New Bitmap(10, 10)).MeasureString(text, font, New SizeF(2048, 23))
+        Using bmp As New Bitmap(10, 10), g As Graphics = Graphics.FromImage(bmp)
+            Return g.MeasureString(text, font, New SizeF(2048, 23))
+        End Using
     End Function
     Public Function FormattaByte(ByVal value As Long) As String
         Dim risultato As String = String.Empty
@@ -321,7 +323,8 @@ Public Module _Stringhe
                 End If
                 abbreviato = abbreviato.Insert(tag.Index, tag.Value)
                 Dim nome As String = Regex.Match(tag.Value, "[a-zA-Z0-9]+").Value
-                If tag.Value.EndsWith("/>") Then 'self closing tag; no matching close tag required
+                ' HTML void elements such as <br> and <img ...> never have a close tag, slash or not.
+                If tag.Value.EndsWith("/>") OrElse Regex.IsMatch(nome, "^(area|base|br|col|embed|hr|img|input|link|meta|param|source|track|wbr)$", RegexOptions.IgnoreCase) Then 'self closing tag; no matching close tag required
                 ElseIf tag.Value.StartsWith("</") Then 'close tag
                     ' chiusura works as a stack: Collection is 1-based, and Remove(Count) pops the
                     ' last open tag.
@@ -444,12 +447,12 @@ Public Module TogliBordoMDI
     ''' WS_EX_CLIENTEDGE is the extended style for the sunken client-edge border.
     ''' </summary>
     Private Const WS_EX_CLIENTEDGE = &H200
-    Declare Auto Function GetWindowLong Lib "user32" (ByVal hWnd As IntPtr, ByVal nIndex As Integer) As Long
-    Declare Auto Function SetWindowLong Lib "user32" (ByVal hWnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As Long) As Long
+    Declare Auto Function GetWindowLong Lib "user32" (ByVal hWnd As IntPtr, ByVal nIndex As Integer) As Integer
+    Declare Auto Function SetWindowLong Lib "user32" (ByVal hWnd As IntPtr, ByVal nIndex As Integer, ByVal dwNewLong As Integer) As Integer
     Public Sub SetMdiClientBorder(_me As Form, showBorder As Boolean)
         For Each ctl As Control In _me.Controls
             If TypeOf ctl Is MdiClient Then
-                Dim dwNewLong As Long
+                Dim dwNewLong As Integer
                 dwNewLong = GetWindowLong(ctl.Handle, GWL_EXSTYLE)
                 If showBorder Then
                     dwNewLong = dwNewLong Or WS_EX_CLIENTEDGE

@@ -127,6 +127,8 @@ Public Class XSLT
             ' and no extension objects are available.
             oXslTransform.Transform(xpd, Nothing, xslStream)
         Catch oEx As Exception
+            ' A stylesheet that does not compile, or a transform that fails, reaches the caller.
+            Throw
         Finally
             ' The output stream is left open here because it backs the returned reader.
             oXmlReaderXsl.Close()
@@ -177,6 +179,8 @@ Public Class XSLT
             oXslTransform.Load(oXmlReaderXsl)
             oXslTransform.Transform(xpd, Nothing, xslStream)
         Catch oEx As Exception
+            ' A stylesheet that does not compile, or a transform that fails, reaches the caller.
+            Throw
         Finally
             oXmlReaderXsl.Close()
             oXmlTextReader.Close()
