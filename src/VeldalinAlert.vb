@@ -122,7 +122,7 @@ Public Property Status() As typeStatus
         End Set
     End Property
 
-    <Category("Veldalin Property"), DefaultValue(GetType(String), "VeldalinLabel"), Browsable(True), Bindable(True), DesignerSerializationVisibility(DesignerSerializationVisibility.Visible), EditorBrowsable(EditorBrowsableState.Always)> _
+    <Category("Veldalin Property"), DefaultValue(GetType(String), "..."), Browsable(True), Bindable(True), DesignerSerializationVisibility(DesignerSerializationVisibility.Visible), EditorBrowsable(EditorBrowsableState.Always)> _
     Public Overrides Property Text() As String
         Get
             Return Me.lblDescrizione.Text

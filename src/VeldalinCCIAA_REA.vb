@@ -28,9 +28,9 @@ Public Class VeldalinCCIAA_REA
     End Sub
 
     Private Sub VeldalinLocation_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-        ' Tag holds the combo width; 101 in the designer matches its designed width. A resize
-        ' resets it to the full width even while the button is shown.
-        CType(Me.ValidatorGenerico.GetValidationSettings(Me.cboCCIAA), Infragistics.Shared.SubObjectBase).Tag = Me.cboCCIAA.Width
+        ' Tag holds the combo width; 101 in the designer matches its designed width. While the
+        ' button is shown it stays 25 less, as in ValidatorGenerico_Validating.
+        CType(Me.ValidatorGenerico.GetValidationSettings(Me.cboCCIAA), Infragistics.Shared.SubObjectBase).Tag = Me.cboCCIAA.Width - If(Me.btnCCIAA.Visible, 25, 0)
     End Sub
 
     Private Sub cboCCIAA_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboCCIAA.ValueChanged

@@ -83,6 +83,7 @@ Public Class VeldalinLabel
         ' TabStop is forced off once the control is created, so a value set earlier does not last;
         ' only later assignments do.
         MyBase.TabStop = False
+        MyBase.OnCreateControl()
     End Sub
 #End Region
    

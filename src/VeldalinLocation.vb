@@ -343,15 +343,15 @@ Public Class VeldalinLocation
         Me.Refresh()
     End Sub
     ''' <summary>
-    ''' Each Tag is reset to the control's current width. The 25-pixel reduction applied in
-    ''' ValidatorGenerico_Validating is therefore not kept across a resize.
+    ''' Each Tag is reset to the control's current width, less the 25 pixels that
+    ''' ValidatorGenerico_Validating takes from the municipality while its button shows.
     ''' </summary>
     Private Sub VeldalinLocation_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         'aggiorno validatore ottimizzazione
         Me.ValidatorGenerico.GetValidationSettings(Me.cboToponimo).Tag = Me.cboToponimo.Width
         Me.ValidatorGenerico.GetValidationSettings(Me.txtIndirizzo).Tag = Me.txtIndirizzo.Width
         Me.ValidatorGenerico.GetValidationSettings(Me.txtNumero).Tag = Me.txtNumero.Width
-        Me.ValidatorGenerico.GetValidationSettings(Me.cboComune).Tag = Me.cboComune.Width
+        Me.ValidatorGenerico.GetValidationSettings(Me.cboComune).Tag = Me.cboComune.Width - If(Me.btnComune.Visible, 25, 0)
         Me.ValidatorGenerico.GetValidationSettings(Me.txtCAP).Tag = Me.txtCAP.Width
     End Sub
 
@@ -632,7 +632,8 @@ Public Class VeldalinLocation
                 End If
 
                 If Not IsNothing(Me._Toponimi) Then
-                    Dim Codice As Integer = Me.cboToponimo.Value
+                    ' Toponimo gives the id, or the text of a type entered outside the list (-2).
+                    Dim Codice As String = Me.Toponimo
                     ' If the full list was showing, it is loaded again in full. The previous code
                     ' is then selected again.
                     Me._Toponimi.CaricaCBO(Me.cboToponimo, IIf(Me.cboToponimo.Rows.Count <= Me._ToponimiBase, Me._ToponimiTutti AndAlso Me._ToponimiTuttiSempre, True), Me._isRequired)

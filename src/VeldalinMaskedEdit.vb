@@ -140,8 +140,9 @@ Partial Public Class VeldalinMaskedEdit
                         ' Mid used as a statement writes no more than aCancellare characters, so
                         ' one underscore of the padded string is never used. The value is written
                         ' back through AccessibilityObject, so the mask's prompt characters are
-                        ' set directly.
-                        Mid(str, Me.SelectionStart + 1, aCancellare) = String.Empty.PadLeft(aCancellare + 1, "_"c)
+                        ' set directly. With the caret past the last character there is nothing
+                        ' to delete.
+                        If Me.SelectionStart < str.Length Then Mid(str, Me.SelectionStart + 1, aCancellare) = String.Empty.PadLeft(aCancellare + 1, "_"c)
                         .Value = str
                     End With
                     ' A single-character delete steps the caret forward, so pressing Delete
@@ -204,16 +205,15 @@ Partial Public Class VeldalinMaskedEdit
                     e.Handled = True
                     Select Case SelectionStart
                         Case 0
-                            ' Backspace rebuilds the mask text by hand. With the caret at 0 on
-                            ' "09:50", the steps give "0950", then "_0950", then "_0:950", then
-                            ' "_0:95" after the cut. The digits shift right and the last minute
-                            ' digit drops.
-                            ValoreCorrente = ValoreCorrente.Replace(":", "").Insert(SelectionStart, "_").Insert(2, ":").Substring(0, 5)
+                            ' Backspace rebuilds the mask text by hand, within the hour: with the
+                            ' caret at 0 on "09:50", the steps give "_09:50", then "_0:50" once the
+                            ' hour's last digit is cut. The colon and the minutes stay.
+                            ValoreCorrente = ValoreCorrente.Insert(SelectionStart, "_").Remove(2, 1)
                             MyBase.Text = ValoreCorrente
                         Case 1
-                            ' With the caret at 1 on "09:50", the steps give "0950", then
-                            ' "0_:950", then "0_:95".
-                            ValoreCorrente = ValoreCorrente.Replace(":", "").Insert(SelectionStart, "_:").Substring(0, 5)
+                            ' With the caret at 1 on "09:50", the steps give "0_9:50", then
+                            ' "0_:50".
+                            ValoreCorrente = ValoreCorrente.Insert(SelectionStart, "_").Remove(2, 1)
                             MyBase.Text = ValoreCorrente
                         Case 3
                             ' With the caret at 3 on "09:50", the steps give "09:_50", then
@@ -398,7 +398,8 @@ Partial Public Class VeldalinMaskedEdit
                     Case typeText.ATECO
                         isvalid = System.Text.RegularExpressions.Regex.IsMatch(value, "^\d{2}\.\d{2}\.\d{2}$")
                     Case typeText.Data
-                        isvalid = System.Text.RegularExpressions.Regex.IsMatch(value, "^\d{2}[\/\-\.]\d{2}[\/\-\.]\d{4}$")
+                        ' A well-shaped text that is no real date, such as 31/04, is not valid.
+                        isvalid = System.Text.RegularExpressions.Regex.IsMatch(value, "^\d{2}[\/\-\.]\d{2}[\/\-\.]\d{4}$") AndAlso IsDate(value)
                         If isvalid Then
                             ' CDate parses with the current culture, so the order of day and month
                             ' follows that culture.
@@ -446,7 +447,7 @@ Partial Public Class VeldalinMaskedEdit
                         Return Me.Text
                     End If
                 Case typeText.Data
-                    If System.Text.RegularExpressions.Regex.IsMatch(MyBase.Text, "^\d{2}[\/\-\.]\d{2}[\/\-\.]\d{4}$") Then
+                    If System.Text.RegularExpressions.Regex.IsMatch(MyBase.Text, "^\d{2}[\/\-\.]\d{2}[\/\-\.]\d{4}$") AndAlso IsDate(MyBase.Text) Then
                         Dim d As Date = CDate(MyBase.Text)
                         ' A date outside MinValue to MaxValue comes back as text, not as a Date.
                         If d.CompareTo(MinValue) < 0 OrElse d.CompareTo(MaxValue) > 0 Then

@@ -88,7 +88,7 @@ Public Class VeldalinProgress
             Return _widthPercent
         End Get
         Set(ByVal value As Integer)
-            If value > 0 OrElse value <= 100 Then
+            If value > 0 AndAlso value <= 100 Then
                 _widthPercent = value
             Else
                 Throw New Exception("Specificare una percentuale compresa tra 1 e 100")
@@ -102,7 +102,7 @@ Public Class VeldalinProgress
             Return _heightPercent
         End Get
         Set(ByVal value As Integer)
-            If value > 0 OrElse value <= 100 Then
+            If value > 0 AndAlso value <= 100 Then
                 _heightPercent = value
             Else
                 Throw New Exception("Specificare una percentuale compresa tra 1 e 100")
@@ -349,7 +349,7 @@ Public Class VeldalinProgress
             ' The bar value is clamped into Minimum..Maximum. With 0..100, a value of 150 shows as
             ' 100.
             pbProgress.Value = Math.Min(Math.Max(value, pbProgress.Minimum), pbProgress.Maximum)
-            Taskbar_ProgressbarValue(value)
+            Taskbar_ProgressbarValue(pbProgress.Value)
 
             ' Refresh repaints at once instead of waiting for the message loop.
             Me.Refresh()

@@ -203,7 +203,7 @@ Public Class VeldalinTextBox
 
     Private _selezioneOnFocus As Boolean = True
     <System.ComponentModel.Category("Veldalin Property"), _
-    System.ComponentModel.DefaultValue(False)> _
+    System.ComponentModel.DefaultValue(True)> _
     Public Property SelezioneOnFocus() As Boolean
         Get
             Return _selezioneOnFocus
@@ -493,24 +493,24 @@ Public Class VeldalinTextBox
                     ' '-', '.' and '+'.
                     impostazioniValidazione.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.Match, "^(?:[\(\)\s\-\.\+0-9]{3,})$")
                 Case typeText.WWW
-                    impostazioniValidazione.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.Match, "(?:(?<protocol>http(?:s?)|ftp)(?:\:\/\/))?(?:(?<usrpwd>\w+\:\w+)(?:\@))?(?<domain>[^/\r\n\:]+)?(?<port>\:\d+)?(?<path>(?:\/.*)*\/)?(?<filename>.*?\.(?<ext>\w{2,4}))?(?<qrystr>\??(?:\w+\=[^\#]+)(?:\&?\w+\=\w+)*)*(?<bkmrk>\#.*)?")
+                    impostazioniValidazione.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.Match, "^(?:(?<protocol>http(?:s?)|ftp)(?:\:\/\/))?(?:(?<usrpwd>\w+\:\w+)(?:\@))?(?<domain>[^/\s\:]+)?(?<port>\:\d+)?(?<path>(?:\/.*)*\/)?(?<filename>.*?\.(?<ext>\w{2,4}))?(?<qrystr>\??(?:\w+\=[^\#]+)(?:\&?\w+\=\w+)*)*(?<bkmrk>\#.*)?$")
                 Case typeText.SoloNumeri
                     If Me.CifreDopoVirgola = 0 Then
                         If _segno = typeSegno.Negativo Then
                             ' All four numeric patterns match empty text, so a blank box passes.
                             ' Without decimals no ',' is accepted, and Positivo drops the leading
                             ' sign.
-                            impostazioniValidazione.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.Match, "^[-+]?\d*\.?\d*$")
+                            impostazioniValidazione.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.Match, "^[-+]?[\d\.]*$")
                         Else
                             'Valori solo >= 0
-                            impostazioniValidazione.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.Match, "^\d*\.?\d*$")
+                            impostazioniValidazione.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.Match, "^[\d\.]*$")
                         End If
                     Else
                         If _segno = typeSegno.Negativo Then
-                            impostazioniValidazione.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.Match, "^[-+]?\d*\.?\d*,?\d*$")
+                            impostazioniValidazione.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.Match, "^[-+]?[\d\.]*,?\d*$")
                         Else
                             'Valori solo >= 0
-                            impostazioniValidazione.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.Match, "^\d*\.?\d*,?\d*$")
+                            impostazioniValidazione.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.Match, "^[\d\.]*,?\d*$")
                         End If
                     End If
                 Case typeText.Password, typeText.PasswordStrong, typeText.PasswordPrivacy

@@ -524,9 +524,9 @@ Public Class VeldalinWizard
                         End If
 
                     Case typeMove.Before
-                        ' Before wraps from the first step to the last whatever Repeat says.
+                        ' At the first step Before wraps to the last one only when Repeat is True.
                         If corrente = 0 Then
-                            i = _key.Length - 1
+                            If _repeat Then i = _key.Length - 1
                         Else
                             i = corrente - 1
                         End If

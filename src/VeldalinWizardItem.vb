@@ -67,6 +67,14 @@ Public Class VeldalinWizardItem
         Me.Size = New Size(larghezza, Me.Height)
     End Sub
 
+    ''' <summary>
+    ''' Labels read as hidden while a container is hidden, so the width is measured again once the
+    ''' item shows.
+    ''' </summary>
+    Private Sub VeldalinWizardItem_VisibleChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.VisibleChanged
+        If Me.Visible Then RefreshDim()
+    End Sub
+
     Property Selezionato() As Boolean
         Set(ByVal value As Boolean)
 

@@ -90,10 +90,19 @@ Public Class ControlsTests
         pwd.Tipo = VeldalinTextBox.typeText.PasswordStrong
         Dim mail As New VeldalinTextBox With {.Name = "mail", .Validator = v}
         mail.Tipo = VeldalinTextBox.typeText.Email
-        Using f = Mostra(num, pwd, mail)
+        Dim web As New VeldalinTextBox With {.Name = "web", .Validator = v}
+        web.Tipo = VeldalinTextBox.typeText.WWW
+        Using f = Mostra(num, pwd, mail, web)
             Entra(num) : Digita(num, "12x34.5") : Esci(num)
             Assert.Equal("1.234,50", num.Text)
             Assert.True(num.isValid, "num" & v.GetNotificationText(num))
+            Entra(num) : Digita(num, "1234567,5") : Esci(num)
+            Assert.Equal("1.234.567,50", num.Text)
+            Assert.True(num.isValid, "num" & v.GetNotificationText(num))
+            Entra(web) : Digita(web, "ciao mondo") : Esci(web)
+            Assert.False(web.isValid)
+            Entra(web) : Digita(web, "http://www.esempio.it/listino.htm") : Esci(web)
+            Assert.True(web.isValid)
             Entra(pwd) : Digita(pwd, "Abcdefg1!") : Esci(pwd)
             Assert.Equal(5, pwd.LivelloPassword)
             Assert.True(pwd.isValid, pwd.Text & v.GetNotificationText(pwd))
@@ -113,7 +122,9 @@ Public Class ControlsTests
         cf.Tipo = VeldalinMaskedEdit.typeText.CodiceFiscale
         Dim ora As New VeldalinMaskedEdit With {.Name = "ora", .Validator = v}
         ora.Tipo = VeldalinMaskedEdit.typeText.Ora
-        Using f = Mostra(cf, ora)
+        Dim giorno As New VeldalinMaskedEdit With {.Name = "giorno", .Validator = v}
+        giorno.Tipo = VeldalinMaskedEdit.typeText.Data
+        Using f = Mostra(cf, ora, giorno)
             Entra(cf) : Digita(cf, "rssmra80a01h501u") : Esci(cf)
             Assert.Equal("RSSMRA80A01H501U", cf.Value)
             Assert.True(cf.isValid, "cf")
@@ -124,6 +135,15 @@ Public Class ControlsTests
             Entra(ora) : Digita(ora, "0950") : Esci(ora)
             Assert.Equal(New TimeSpan(9, 50, 0), ora.Value)
             Assert.True(ora.isValid, ora.Text & "|" & ora.AccessibilityObject.Value & "|" & v.GetNotificationText(ora))
+            ' Delete past the end does nothing; Backspace in the hour leaves the minutes alone.
+            Entra(ora) : ora.SelectionStart = 5 : Tasto(ora, Keys.Delete)
+            Assert.Equal("09:50", ora.AccessibilityObject.Value)
+            ora.SelectionStart = 1 : Tasto(ora, Keys.Back)
+            Assert.Equal("0_:50", ora.AccessibilityObject.Value)
+            ' A well-shaped date that does not exist is invalid, not an error.
+            giorno.Text = "31/04/2024"
+            Assert.False(giorno.isValid)
+            Assert.Equal("31/04/2024", giorno.Value)
         End Using
     End Sub
 
@@ -154,9 +174,12 @@ Public Class ControlsTests
     <Fact>
     Public Sub Didascalie()
         Dim lbl As New VeldalinLabel With {.Text = "Cognome"}
+        Dim caricata As Boolean = False
+        AddHandler lbl.Load, Sub() caricata = True
         Dim obb As New ucObbligatorio
         Dim tit As New VeldalinTitle With {.Text = "Anagrafica"}
         Using f = Mostra(lbl, obb, tit)
+            Assert.True(caricata)
             Assert.False(Trova(Of Control)(lbl, "lblObbligatorio").Visible)
             lbl.Obbligatorio = True
             Assert.True(Trova(Of Control)(lbl, "lblObbligatorio").Visible)
@@ -236,6 +259,13 @@ Public Class ControlsTests
             Assert.Equal({"datiNone", "contoAfter", "datiBefore"}, mosse)
             Assert.Equal(DockStyle.Fill, w("dati").Dock)
             Assert.Equal(DockStyle.Right, w("conto").Dock)
+            ' A title set while the wizard is hidden is measured once it shows.
+            CType(w, Control).Visible = False
+            w("conto").Titolo = "Conto corrente bancario"
+            CType(w, Control).Visible = True
+            Dim mostrata = w("conto").Width
+            w("conto").Titolo = "Conto corrente bancario"
+            Assert.Equal(w("conto").Width, mostrata)
         End Using
     End Sub
 
@@ -392,7 +422,11 @@ Public Class ControlsTests
         Using f = Mostra(w)
             w.Seleziona(VeldalinWizard.typeMove.Before)
             w.Seleziona(VeldalinWizard.typeMove.Before)
+            Assert.Equal("a", w.Selezionato)
+            w.Repeat = True
+            w.Seleziona(VeldalinWizard.typeMove.Before)
             Assert.Equal("c", w.Selezionato)
+            w.Repeat = False
             w.Seleziona(VeldalinWizard.typeMove.After)
             Assert.Equal("c", w.Selezionato)
             w.Repeat = True

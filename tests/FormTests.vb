@@ -89,6 +89,8 @@ Public Class FormTests
             Assert.Equal(SyveRen.VeldalinProgress.typeStatusActivityIndicator.Started, p.StatusActivityIndicator)
             p.Visible = False
             Assert.Equal(SyveRen.myForm.typestato.attivo, frm.Stato)
+            Assert.ThrowsAny(Of Exception)(Sub() p.WidthPercent = 0)
+            Assert.ThrowsAny(Of Exception)(Sub() p.HeightPercent = 101)
             frm.Close()
         End Using
     End Sub

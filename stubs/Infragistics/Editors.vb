@@ -337,6 +337,17 @@ Namespace Infragistics.Win.UltraWinMaskedEdit
                 _setting = False
             End Try
         End Sub
+        Private Shared ReadOnly KeyDownKey As Object = If(Type.GetType("Mono.Runtime") Is Nothing, Nothing, GetType(Control).GetField("KeyDownEvent", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).GetValue(Nothing))
+        ''' <summary>Mono's MaskedTextBox deletes on Delete without raising KeyDown: raise it first, so a handler can take the key.</summary>
+        Protected Overrides Function ProcessKeyMessage(ByRef m As Message) As Boolean
+            If KeyDownKey IsNot Nothing AndAlso m.Msg = &H100 AndAlso CType(m.WParam.ToInt32, Keys) = Keys.Delete Then
+                Dim h = TryCast(Events(KeyDownKey), KeyEventHandler)
+                Dim e As New KeyEventArgs(Keys.Delete Or ModifierKeys)
+                If h IsNot Nothing Then h(Me, e)
+                If e.Handled Then Return True
+            End If
+            Return MyBase.ProcessKeyMessage(m)
+        End Function
         Protected Overrides Function CreateAccessibilityInstance() As AccessibleObject
             Return New DisplayAccessibleObject(Me)
         End Function
