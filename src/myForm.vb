@@ -469,10 +469,10 @@ Public Class myForm
             End Get
             Set(ByVal value As Boolean)
                 ' Every public setter here follows the same pattern. It acts only when the value
-                ' differs from the snapshot in _OLD, which holds the last value set. The live button
-                ' changes only while not frozen. The snapshot is always updated so UnFreeze can
-                ' restore it. The value is forwarded to the shared taskbar only when myForms is available,
-                ' this form is not the main form, and it is not frozen.
+                ' differs from the snapshot in _OLD, which holds the last value set. The live
+                ' button changes only while not frozen. The snapshot is always updated so UnFreeze
+                ' can restore it. The value is forwarded to the shared taskbar only when myForms is
+                ' available, this form is not the main form, and it is not frozen.
                 If Not _OLD.Button_Visible(index) = value Then
                     If Not _freezed Then _buttons(index).Visible = value
                     _OLD.Button_Visible(index) = value
