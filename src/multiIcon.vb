@@ -70,15 +70,8 @@ Public Class multiIcon
 		_icoStream.Seek(0, SeekOrigin.Begin)
 
 		_header = New iconHeader(_icoStream)
-		' The upper bound is evaluated once, so calling Remove inside the loop does not cut the
-		' loop short; every directory entry is still read.
 		For i As Int32 = 0 To _header.Count - 1
-			Dim _ie As New iconEntry(_header, _icoStream)
-			If _ie.Size.Width + _ie.Size.Height > 0 Then
-				_icons.Add(_ie)
-			Else
-				_header.Remove()
-			End If
+			_icons.Add(New iconEntry(_header, _icoStream))
 		Next
 	End Sub
 	Private Function ReadIcoFile(ByVal filename As String) As MemoryStream
