@@ -208,6 +208,14 @@ Public Class DatabaseTests
             cbo.ValueMember = "Codice"
             Assert.True(regioni.Matches(10L, Nothing))
             Assert.False(regioni.Matches(30L, Nothing))
+            Dim senzaSegno As New DataTable
+            senzaSegno.Columns.Add("Codice", GetType(UInteger))
+            senzaSegno.Rows.Add(7UI)
+            cbo.DataSource = senzaSegno
+            cbo.DataBind()
+            cbo.ValueMember = "Codice"
+            Assert.True(regioni.Matches(7, Nothing))
+            Assert.False(regioni.Matches(99, Nothing))
 
             editor.Items.Add("F", "Femmina")
             Dim perEditor As ICondition_Combo = New ICondition_Combo(editor).Clone
