@@ -493,7 +493,7 @@ Public Class VeldalinTextBox
                     ' '-', '.' and '+'.
                     impostazioniValidazione.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.Match, "^(?:[\(\)\s\-\.\+0-9]{3,})$")
                 Case typeText.WWW
-                    impostazioniValidazione.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.Match, "^(?:(?<protocol>http(?:s?)|ftp)(?:\:\/\/))?(?:(?<usrpwd>\w+\:\w+)(?:\@))?(?<domain>[^/\s\:]+)?(?<port>\:\d+)?(?<path>(?:\/.*)*\/)?(?<filename>.*?\.(?<ext>\w{2,4}))?(?<qrystr>\??(?:\w+\=[^\#]+)(?:\&?\w+\=\w+)*)*(?<bkmrk>\#.*)?$")
+                    impostazioniValidazione.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.Match, "^(?:(?<protocol>http(?:s?)|ftp)(?:\:\/\/))?(?:(?<usrpwd>\w+\:\w+)(?:\@))?(?<domain>[^/\s\:]+)?(?<port>\:\d+)?(?<path>(?:\/.*)*\/?)?(?<filename>.*?\.(?<ext>\w{2,4}))?(?<qrystr>\??(?:\w+\=[^\#]+)(?:\&?\w+\=\w+)*)*(?<bkmrk>\#.*)?$")
                 Case typeText.SoloNumeri
                     If Me.CifreDopoVirgola = 0 Then
                         If _segno = typeSegno.Negativo Then

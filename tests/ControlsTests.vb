@@ -101,8 +101,10 @@ Public Class ControlsTests
             Assert.True(num.isValid, "num" & v.GetNotificationText(num))
             Entra(web) : Digita(web, "ciao mondo") : Esci(web)
             Assert.False(web.isValid)
-            Entra(web) : Digita(web, "http://www.esempio.it/listino.htm") : Esci(web)
-            Assert.True(web.isValid)
+            For Each indirizzo In {"http://www.esempio.it/listino.htm", "https://www.comune.esempio.it/uffici", "http://www.esempio.it/a/b?x=1"}
+                Entra(web) : Digita(web, indirizzo) : Esci(web)
+                Assert.True(web.isValid, indirizzo)
+            Next
             Entra(pwd) : Digita(pwd, "Abcdefg1!") : Esci(pwd)
             Assert.Equal(5, pwd.LivelloPassword)
             Assert.True(pwd.isValid, pwd.Text & v.GetNotificationText(pwd))
