@@ -29,8 +29,9 @@ Public Class VeldalinCCIAA_REA
 
     Private Sub VeldalinLocation_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' Tag holds the combo width; 101 in the designer matches its designed width. While the
-        ' button is shown it stays 25 less, as in ValidatorGenerico_Validating.
-        CType(Me.ValidatorGenerico.GetValidationSettings(Me.cboCCIAA), Infragistics.Shared.SubObjectBase).Tag = Me.cboCCIAA.Width - If(Me.btnCCIAA.Visible, 25, 0)
+        ' button is shown the combo is already 25 narrower (ValidatorGenerico_Validating), so the
+        ' Tag keeps that.
+        CType(Me.ValidatorGenerico.GetValidationSettings(Me.cboCCIAA), Infragistics.Shared.SubObjectBase).Tag = Me.cboCCIAA.Width
     End Sub
 
     Private Sub cboCCIAA_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboCCIAA.ValueChanged

@@ -343,15 +343,15 @@ Public Class VeldalinLocation
         Me.Refresh()
     End Sub
     ''' <summary>
-    ''' Each Tag is reset to the control's current width, less the 25 pixels that
-    ''' ValidatorGenerico_Validating takes from the municipality while its button shows.
+    ''' Each Tag is reset to the control's current width. While the municipality's button shows,
+    ''' that combo is already 25 pixels narrower (ValidatorGenerico_Validating), so its Tag keeps it.
     ''' </summary>
     Private Sub VeldalinLocation_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         'aggiorno validatore ottimizzazione
         Me.ValidatorGenerico.GetValidationSettings(Me.cboToponimo).Tag = Me.cboToponimo.Width
         Me.ValidatorGenerico.GetValidationSettings(Me.txtIndirizzo).Tag = Me.txtIndirizzo.Width
         Me.ValidatorGenerico.GetValidationSettings(Me.txtNumero).Tag = Me.txtNumero.Width
-        Me.ValidatorGenerico.GetValidationSettings(Me.cboComune).Tag = Me.cboComune.Width - If(Me.btnComune.Visible, 25, 0)
+        Me.ValidatorGenerico.GetValidationSettings(Me.cboComune).Tag = Me.cboComune.Width
         Me.ValidatorGenerico.GetValidationSettings(Me.txtCAP).Tag = Me.txtCAP.Width
     End Sub
 

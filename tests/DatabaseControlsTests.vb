@@ -49,6 +49,12 @@ Public Class DatabaseControlsTests
             loc.NumeroCivico = "1"
             Assert.True(loc.Check())
             Assert.Equal("PIAZZA", loc.ToponimoDescrizione)
+            Dim largo = cbo.Width
+            loc.Comune = "ZZZZ"
+            Assert.Equal(largo - 25, cbo.Width)
+            loc.Width += 50
+            loc.Comune = "H501"
+            Assert.Equal(largo + 50, cbo.Width)
         End Using
     End Sub
 
@@ -65,6 +71,14 @@ Public Class DatabaseControlsTests
             Assert.True(ctl.Check())
             ctl.CCIAA = "l'aquila"
             Assert.Equal("AQ", ctl.CCIAA)
+            ' A code not in the list narrows the combo for the alert button; after a resize a listed
+            ' code gives the combo its whole new width back.
+            Dim cbo = Trova(Of UltraCombo)(ctl, "cboCCIAA"), largo = cbo.Width
+            ctl.CCIAA = "XX"
+            Assert.Equal(largo - 25, cbo.Width)
+            ctl.Width += 50
+            ctl.CCIAA = "MI"
+            Assert.Equal(largo + 50, cbo.Width)
         End Using
     End Sub
 
