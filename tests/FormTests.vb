@@ -121,6 +121,11 @@ Public Class FormTests
             Assert.Empty(utb.UIElement.ChildElements.OfType(Of UltraToolBarManagerMDI.DeliverImageUIElement))
             Assert.Equal(12, utb.UIElement.ChildElements.OfType(Of UltraToolBarManagerMDI.DeliverTextUIElement).Single(Function(x) x.Key = "titolo1").Rect.X)
 
+            ' From an icon the logo is its 32x32 entry, even one after a 256-pixel entry.
+            utb.CreationFilter = New UltraToolBarManagerMDI(New Icon(New MemoryStream(IconXmlTests.IcoBytes(256, 32))), titolo, Nothing)
+            utb.EndUpdate()
+            Assert.Equal(New Size(32, 32), utb.UIElement.ChildElements.OfType(Of UltraToolBarManagerMDI.DeliverImageUIElement).Single.Image.Size)
+
             utb.CreationFilter = New UltraToolBarManagerForm(logo)
             utb.EndUpdate()
             Assert.Single(utb.UIElement.ChildElements.OfType(Of UltraToolBarManagerForm.DeliverImageUIElement))

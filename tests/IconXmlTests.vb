@@ -4,7 +4,7 @@ Public Class IconXmlTests
     ' Multi-image icons and XML by path / XSLT (jobs 11-12).
 
     ' An .ico file with one 32-bit image per size.
-    Private Shared Function IcoBytes(ParamArray sizes() As Integer) As Byte()
+    Friend Shared Function IcoBytes(ParamArray sizes() As Integer) As Byte()
         Dim ms As New MemoryStream, bw As New BinaryWriter(ms)
         bw.Write(CShort(0)) : bw.Write(CShort(1)) : bw.Write(CShort(sizes.Length))
         Dim offset = 6 + 16 * sizes.Length

@@ -127,10 +127,12 @@ Namespace InfragisticsCustomize
             Else
                 Dim cico As Drawing.Icon = Nothing
                 For i As Integer = 0 To multiCico.Header.Count - 1
-                    cico = multiCico(i).Icon
-                    ' Comparing the string forms compares both width and height.
-                    If cico.Size.ToString = New Size(32, 32).ToString Then
-                        _image = multiCico(i).Icon.ToBitmap
+                    ' Comparing the string forms compares both width and height. The entry's own size
+                    ' is read, so no Icon is built for entries that are not chosen (a 256-pixel one
+                    ' can't be built under Mono).
+                    If multiCico(i).Size.ToString = New Size(32, 32).ToString Then
+                        cico = multiCico(i).Icon
+                        _image = cico.ToBitmap
                         Exit For
                     End If
                 Next
