@@ -92,7 +92,8 @@ Namespace VeldalinCondition
 						Case GetType(Int16).ToString, GetType(Int32).ToString, GetType(Int64).ToString, GetType(Byte).ToString, GetType(Decimal).ToString, GetType(Single).ToString, GetType(Double).ToString, GetType(Boolean).ToString
 							stringaCondizione = _combo.ValueMember & " = " & Convert.ToString(value, Globalization.CultureInfo.InvariantCulture)
 						Case Else
-							' Any other type (UInteger, SByte, Char...) is compared with the value's text, which the filter converts to the column's type.
+							' Any other type (UInteger, SByte, Char...) is compared with the value's text,
+							' which the filter converts to the column's type.
 							stringaCondizione = _combo.ValueMember & " = '" & _Databases.SqlInjection(Convert.ToString(value, Globalization.CultureInfo.InvariantCulture)) & "'"
 					End Select
 					Return CBool(tbl.Compute("Count(" & _combo.ValueMember & ")", stringaCondizione))
