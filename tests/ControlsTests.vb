@@ -2,7 +2,7 @@ Imports System.Reflection
 Imports Infragistics.Win.Misc
 
 ''' <summary>
-''' Input controls and forms (jobs 26-30, 32-36, 39), each on a form shown under Xvfb and driven
+''' Input controls and forms, each on a form shown under Xvfb and driven
 ''' as a person would: focus, keys through the control's own message handling, leave, click.
 ''' </summary>
 <Collection("Finestre")>
@@ -372,7 +372,7 @@ Public Class ControlsTests
         End Using
     End Sub
 
-    ' Rules the jobs rest on.
+    ' Rules the controls rest on.
 
     <Fact>
     Public Sub TastiRifiutati()

@@ -1,5 +1,5 @@
 Public Class CryptoZipTests
-    ' Symmetric/asymmetric encryption, hashes and compression (jobs 7-9).
+    ' Symmetric/asymmetric encryption, hashes and compression.
 
     <Fact>
     Public Sub SimmetricaEHash()

@@ -1,7 +1,7 @@
 Imports Infragistics.Win.UltraWinGrid
 Imports Infragistics.Win.UltraWinEditors
 
-' Jobs 40-42: the address control, the chamber + REA control and the codice fiscale dialog on shown forms,
+' The address control, the chamber + REA control and the codice fiscale dialog on shown forms,
 ' over the data set the SQL Server fixture inserts.
 <Collection("SqlServer")>
 Public Class DatabaseControlsTests

@@ -1,5 +1,5 @@
 Public Class DatabaseStringTests
-    ' Connection string and quote escaping (job 17).
+    ' Connection string and quote escaping.
 
     <Fact>
     Public Sub StringaConnessioneEApici()

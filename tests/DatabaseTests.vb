@@ -4,7 +4,7 @@ Imports SyveRen.Databases.TbComuni
 Imports SyveRen.Databases.TbComuni.StatiEsteri
 Imports SyveRen.VeldalinCondition
 
-' Jobs 18-25 against the SQL Server stand-in, on the data set the fixture inserts.
+' The database members against the SQL Server stand-in, on the data set the fixture inserts.
 <Collection("SqlServer")>
 Public Class DatabaseTests
     Private ReadOnly _sql As SqlServerStandIn

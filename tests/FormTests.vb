@@ -4,7 +4,7 @@ Imports Infragistics.Win.UltraWinToolbars
 
 <Assembly: CollectionBehavior(DisableTestParallelization:=True)>
 
-' Jobs 37-39: the base form, its registry and taskbar, the wait overlay on it, and the ribbon filters.
+' The base form, its registry and taskbar, the wait overlay on it, and the ribbon filters.
 Public Class FormTests
 
     Private Shared Sub Premi(ByVal c As Control, ByVal metodo As String, ByVal e As EventArgs)

@@ -1,7 +1,7 @@
 Imports System.Xml
 
 Public Class IconXmlTests
-    ' Multi-image icons and XML by path / XSLT (jobs 11-12).
+    ' Multi-image icons and XML by path / XSLT.
 
     ' An .ico file with one 32-bit image per size.
     Friend Shared Function IcoBytes(ParamArray sizes() As Integer) As Byte()

@@ -2,7 +2,7 @@ Imports System.Threading
 
 Public Class UtilityTests
     ' Codice fiscale, partita IVA, amounts in words, text/number/date/colour helpers,
-    ' keyed collection, running programs and culture (jobs 1-6, 10, 14).
+    ' keyed collection, running programs and culture.
 
     <Fact>
     Public Sub CodiceFiscaleDaDati()
