@@ -87,8 +87,8 @@ Namespace InfragisticsCustomize
             'Close button in all Layouts
             rc.SetCustomizedString("DesktopAlertCloseButtonUIElement_ToolTipText", "Chiudere")
 
-            'settings for language in Brisatec controls
-            'Modifica stringa per impostazioni lingua controlli Brisatec
+            'settings for language in Infragistics controls
+            'Modifica stringa per impostazioni lingua controlli Infragistics
             rc.SetCustomizedString("NotificationSettings_DefaultText", "Il valore '{0}' non è valido")
 
             'This string is used when a value is not found for a Date value

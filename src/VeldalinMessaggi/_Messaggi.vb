@@ -6,7 +6,7 @@ Public Module _Messaggi
 
     Public Const MSG_VALIDAZIONE As String = "Salvataggio non riuscito per i seguenti errori:"
 
-#Region "Modified string for language settings in Brisatec controls"
+#Region "Modified string for language settings in Infragistics controls"
     ''' <summary>
     ''' These texts repeat those CustomizeStrings sets for the NotificationSettings keys; change
     ''' both together. {0} is the value and {1} the target type name.
