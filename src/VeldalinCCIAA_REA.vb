@@ -27,11 +27,11 @@ Public Class VeldalinCCIAA_REA
         '----------------------------------------------------------------------------------------------------------------
     End Sub
 
-    Private Sub VeldalinLocation_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Private Sub VeldalinCCIAA_REA_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
         ' Tag holds the combo width; 101 in the designer matches its designed width. While the
         ' button is shown the combo is already 25 narrower (ValidatorGenerico_Validating), so the
         ' Tag keeps that.
-        CType(Me.ValidatorGenerico.GetValidationSettings(Me.cboCCIAA), Infragistics.Shared.SubObjectBase).Tag = Me.cboCCIAA.Width
+        Me.ValidatorGenerico.GetValidationSettings(Me.cboCCIAA).Tag = Me.cboCCIAA.Width
     End Sub
 
     Private Sub cboCCIAA_ValueChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cboCCIAA.ValueChanged
@@ -50,7 +50,7 @@ Public Class VeldalinCCIAA_REA
     ''' first appears and restored only when it hides, so repeated validations keep it balanced.
     ''' </summary>
     Private Sub ValidatorGenerico_Validating(ByVal sender As Object, ByVal e As Infragistics.Win.Misc.ValidatingEventArgs) Handles ValidatorGenerico.Validating
-        If TypeOf e.Control Is Infragistics.Win.UltraWinGrid.UltraCombo AndAlso CType(e.Control, Infragistics.Win.UltraWinGrid.UltraCombo).Name = Me.cboCCIAA.Name Then
+        If TypeOf e.Control Is Infragistics.Win.UltraWinGrid.UltraCombo AndAlso e.Control.Name = Me.cboCCIAA.Name Then
             If Me.cboCCIAA.Value = "--" Then
                 Me.cboCCIAA.Appearance.ImageBackground = Global.SyveRen.My.Resources.Resources.backcolor_alert
                 Me.cboCCIAA.Appearance.ImageBackgroundStyle = Infragistics.Win.ImageBackgroundStyle.Stretched
@@ -95,12 +95,12 @@ Public Class VeldalinCCIAA_REA
     ''' </summary>
     Private Function Check(ByVal force As Boolean) As Boolean
 
-        Dim CCIAA_REA As Boolean = HasValues()
-        If CCIAA_REA AndAlso force Then
+        Dim haValori As Boolean = HasValues()
+        If haValori AndAlso force Then
 
         Else
             If _isRequired = False Then
-                If Not CCIAA_REA Then CheckFalse() : Return True
+                If Not haValori Then CheckFalse() : Return True
                 Return False
             End If
         End If
@@ -115,9 +115,7 @@ Public Class VeldalinCCIAA_REA
             .IsRequired = True
         End With
 
-        Dim ret_val As Boolean = ValidatorGenerico.Validate("ValidationCCIAA", True, False).IsValid
-
-        Return ret_val
+        Return ValidatorGenerico.Validate("ValidationCCIAA", True, False).IsValid
 
     End Function
 

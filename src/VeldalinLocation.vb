@@ -49,10 +49,10 @@ Public Class VeldalinLocation
 
     Private Sub cboToponimo_RowSelected(ByVal sender As Object, ByVal e As RowSelectedEventArgs) Handles cboToponimo.RowSelected
 
-        ' The full list is loaded only when value 171 is chosen, the basic list is still loaded
+        ' The full list is loaded only when value ALTRO_ID is chosen, the basic list is still loaded
         ' and ToponimiTutti is set.
         If IsNothing(cboToponimo.SelectedRow) Then
-        ElseIf Assegna(cboToponimo.Value, "") = 171 AndAlso cboToponimo.Rows.Count <= Me._ToponimiBase AndAlso Me._ToponimiTutti Then
+        ElseIf Assegna(cboToponimo.Value, "") = typeTipoToponimo.ALTRO_ID AndAlso cboToponimo.Rows.Count <= Me._ToponimiBase AndAlso Me._ToponimiTutti Then
 
             'carico tutti i toponimi
             Me._Toponimi.CaricaCBO(cboToponimo, True, Me._isRequired)
@@ -159,7 +159,7 @@ Public Class VeldalinLocation
         If Assegna(Me.cboComune.Value, "") <> "" Then HasValues = True
 
         'Toponimo
-        If Nz(Me.cboToponimo.Value, "") <> -1 Then HasValues = True
+        If Nz(Me.cboToponimo.Value, "") <> typeTipoToponimo.SELEZIONA_ID Then HasValues = True
 
         'indirizzo
         If Me.txtIndirizzo.Text.Length > 0 Then HasValues = True
@@ -184,16 +184,16 @@ Public Class VeldalinLocation
     ''' the control is not required, nothing changes and False is returned.
     ''' </summary>
     Private Function Check(ByVal force As Boolean) As Boolean
-        Dim value As Boolean = Me.HasValues()
+        Dim haValori As Boolean = Me.HasValues()
 
-        If (value AndAlso force) OrElse Me._isRequired Then
+        If (haValori AndAlso force) OrElse Me._isRequired Then
             With Me.ValidatorGenerico.GetValidationSettings(Me.cboComune)
                 .Condition = New OperatorCondition(ConditionOperator.NotEquals, "")
                 .IsRequired = True
             End With
 
             With Me.ValidatorGenerico.GetValidationSettings(Me.cboToponimo)
-                .Condition = New OperatorCondition(ConditionOperator.NotEquals, -1)
+                .Condition = New OperatorCondition(ConditionOperator.NotEquals, typeTipoToponimo.SELEZIONA_ID)
                 .IsRequired = True
             End With
 
@@ -219,7 +219,7 @@ Public Class VeldalinLocation
             End With
 
             Return Me.ValidatorGenerico.Validate("ValidationIndirizzo", True, False).IsValid
-        ElseIf Not value Then
+        ElseIf Not haValori Then
             Call Me.CheckFalse()
             Return True
         End If
@@ -369,8 +369,8 @@ Public Class VeldalinLocation
         Get
             ' -1 is the empty entry and -2 is a type entered outside the list.
             If Not IsNothing(Me.cboToponimo) _
-            AndAlso Me.cboToponimo.Value <> -1 _
-            AndAlso Me.cboToponimo.Value <> -2 Then
+            AndAlso Me.cboToponimo.Value <> typeTipoToponimo.SELEZIONA_ID _
+            AndAlso Me.cboToponimo.Value <> typeTipoToponimo.EXTERNALVALUE_ID Then
                 Return True
             Else
                 Return False
@@ -381,11 +381,11 @@ Public Class VeldalinLocation
     Public Property Toponimo() As String
         Get
             ' For an entry outside the list the description is returned instead of the id.
-            If IsNothing(Me.cboToponimo.SelectedRow) OrElse Me.cboToponimo.Value = -1 Then
+            If IsNothing(Me.cboToponimo.SelectedRow) OrElse Me.cboToponimo.Value = typeTipoToponimo.SELEZIONA_ID Then
 
                 Return Nothing
 
-            ElseIf Me.cboToponimo.Value = -2 Then
+            ElseIf Me.cboToponimo.Value = typeTipoToponimo.EXTERNALVALUE_ID Then
 
                 Return Me.cboToponimo.SelectedRow.Cells("Descrizione").Value
 
@@ -406,8 +406,8 @@ Public Class VeldalinLocation
             ' does nothing.
             If IsNothing(Me._Toponimi) Then Exit Property
 
-            If value.Length = 0 OrElse value = "0" OrElse value = CStr(-1) Then
-                Me.cboToponimo.Value = -1
+            If value.Length = 0 OrElse value = "0" OrElse value = CStr(typeTipoToponimo.SELEZIONA_ID) Then
+                Me.cboToponimo.Value = typeTipoToponimo.SELEZIONA_ID
                 Exit Property
             End If
 
@@ -429,7 +429,7 @@ Public Class VeldalinLocation
     <System.ComponentModel.Category("Veldalin Property")> _
     Public ReadOnly Property ToponimoDescrizione() As String
         Get
-            If IsNothing(Me.cboToponimo.SelectedRow) OrElse Me.cboToponimo.Value = -1 Then Return Nothing
+            If IsNothing(Me.cboToponimo.SelectedRow) OrElse Me.cboToponimo.Value = typeTipoToponimo.SELEZIONA_ID Then Return Nothing
             Return Me.cboToponimo.SelectedRow.Cells("Descrizione").Value
         End Get
     End Property
@@ -736,20 +736,20 @@ Public Class VeldalinLocation
     Private Sub ValidatorGenerico_Validating(sender As Object, e As Infragistics.Win.Misc.ValidatingEventArgs) Handles ValidatorGenerico.Validating
         'SE CONTROL EQUALS COMUNE CONTROLLO ESTINTO
         If TypeOf e.Control Is UltraCombo Then
-            If CType(e.Control, UltraCombo).Name = cboComune.Name Then
+            If e.Control.Name = cboComune.Name Then
                 ' The alert is shown for the "--" entry or for a row whose Includi cell is true. A
                 ' row with Includi false is labelled as not in the list, and one with Includi true
                 ' as extinct.
-                Dim canrun = If(cboComune.Value = "--" OrElse (Not IsNothing(cboComune.SelectedRow) AndAlso cboComune.SelectedRow.Cells("Includi").Value), True, False)
+                Dim mostraAvviso = If(cboComune.Value = "--" OrElse (Not IsNothing(cboComune.SelectedRow) AndAlso cboComune.SelectedRow.Cells("Includi").Value), True, False)
 
-                If canrun Then
+                If mostraAvviso Then
                     'aggiungo pulsante e info
                     Me.cboComune.Appearance.ImageBackground = My.Resources.backcolor_alert
                     Me.cboComune.Appearance.ImageBackgroundStyle = ImageBackgroundStyle.Tiled
                     If Me.btnComune.Visible = False Then 'ridimensionamento validatore
                         ' While btnComune is visible the Tag is kept 25 less than the combo width,
                         ' for example 210 becomes 185. The visibility test makes the subtraction
-                        ' and the restore at 1151 each happen only once per change.
+                        ' and the restore below each happen only once per change.
                         e.ValidationSettings.Tag = e.ValidationSettings.Tag - 25
                     End If
                     Me.btnComune.Visible = True
@@ -767,9 +767,9 @@ Public Class VeldalinLocation
                     Me.btnComune.Visible = False
                 End If
 
-            ElseIf CType(e.Control, UltraCombo).Name = cboToponimo.Name Then
+            ElseIf e.Control.Name = cboToponimo.Name Then
                 'SE CONTROL EQUALS TOPONIMO ALTRO CONTROLLO
-                If Me.cboToponimo.Value = -2 Then
+                If Me.cboToponimo.Value = typeTipoToponimo.EXTERNALVALUE_ID Then
                     'aggiungo pulsante e info
                     Me.cboToponimo.Appearance.ImageBackground = My.Resources.backcolor_alert
                     Me.cboToponimo.Appearance.ImageBackgroundStyle = ImageBackgroundStyle.Tiled

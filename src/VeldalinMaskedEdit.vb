@@ -341,8 +341,7 @@ Partial Public Class VeldalinMaskedEdit
                         ' Besides a full "dd.dd.dd", the text ".." on its own also matches.
                         valSett.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.Match, "(^\d{2}\.\d{2}\.\d{2}$)|(?:^\.\.$)")
                     Case typeText.Data
-                        Dim x As New Infragistics.Win.RangeCondition(MinValue, MaxValue, GetType(System.DateTime))
-                        valSett.Condition = x
+                        valSett.Condition = New Infragistics.Win.RangeCondition(MinValue, MaxValue, GetType(System.DateTime))
                     Case typeText.Ora
                         ' The first hour digit is only limited to 0 to 2, and either ":" or "." is
                         ' allowed as the separator. So "25:10" passes here and is rejected later
@@ -587,9 +586,9 @@ Partial Public Class VeldalinMaskedEdit
         RefreshTipo()
         If Not IsNothing(_validator) Then
             Dim valSetting As ValidationSettings = _validator.GetValidationSettings(Me)
-            'INFRAGISTICI : Tolgo il test sul ValidationGroup
-            Dim ValidationGroup As String = String.Empty
-            If Not IsNothing(valSetting.ValidationGroup) Then ValidationGroup = valSetting.ValidationGroup.Key
+            'INFRAGISTICS : Tolgo il test sul ValidationGroup
+            Dim vecchioGruppo As String = String.Empty
+            If Not IsNothing(valSetting.ValidationGroup) Then vecchioGruppo = valSetting.ValidationGroup.Key
             ' The control is moved into its own group, "validation" & Name, so Validate checks
             ' only this control. The original group is put back at the end.
             valSetting.ValidationGroup = _validator.ValidationGroups("validation" & Me.Name)
@@ -598,39 +597,39 @@ Partial Public Class VeldalinMaskedEdit
             ' A format match is followed by the content checks below. On failure, a NotEquals
             ' condition on the current text always fails, which makes the message show.
             If _validator.Validate("validation" & Me.Name, True, False).IsValid Then
-                Dim videva As String = String.Empty
+                Dim messaggioErrore As String = String.Empty
                 Select Case _tipo2
                     Case typeText.CodiceFiscale
                         'SE LA VALIDAZIONE DI SOPRA HA SUCCESSO VUOL DIRE CHE IL CODICE NELLA FORMA E' CORRETTO....PROCEDIAMO CON IL OSSESSO PER LA SINTATTICA E VERIFICA CON IL COMUNE
                         Dim CF As New clsCodiceFiscale(Text, True)
-                        If Not CF.Valido Then videva = CF.MessaggioErrore
+                        If Not CF.Valido Then messaggioErrore = CF.MessaggioErrore
                         'Validazione del CF ---->>> FINE
                     Case typeText.PartitaIVA
                         'SE LA VALIDAZIONE DI SOPRA HA SUCCESSO VUOL DIRE CHE IL CODICE NELLA FORMA E' CORRETTO....PROCEDIAMO CON IL OSSESSO PER LA SINTATTICA
                         Dim PI As New clsPartitaIVA(Text, True)
-                        If Not PI.Valido Then videva = PI.MessaggioErrore
+                        If Not PI.Valido Then messaggioErrore = PI.MessaggioErrore
                         'Validazione del PI ---->>> FINE
                     Case typeText.CAP
 
                     Case typeText.ATECO
 
                     Case typeText.Data
-                        If Not IsDate(Text) Then videva = "Formato della data non corretto"
+                        If Not IsDate(Text) Then messaggioErrore = "Formato della data non corretto"
                     Case typeText.Ora
                         If Me.Text.Length = 5 Then
                             Dim h() As String = Me.Text.Split(":"c)
                             ' Only a five-character value is checked. Hours 24 to 29 get past the
                             ' mask condition and are rejected here.
-                            If CDbl(h(0)) >= 24 Then videva = "Formato dell'ora non corretto"
-                            If CDbl(h(1)) >= 60 Then videva = "Formato dell'ora non corretto"
+                            If CDbl(h(0)) >= 24 Then messaggioErrore = "Formato dell'ora non corretto"
+                            If CDbl(h(1)) >= 60 Then messaggioErrore = "Formato dell'ora non corretto"
                         End If
                     Case typeText.CodiceCatastale
                 End Select
 
-                If videva.Length > 0 Then
+                If messaggioErrore.Length > 0 Then
                     valSetting.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.NotEquals, Text)
                     ' Here NotificationTextDefault, if set, wins over the specific message.
-                    valSetting.NotificationSettings.Text = IIf(_NotificationTextDefault.Length > 0, _NotificationTextDefault, videva)
+                    valSetting.NotificationSettings.Text = IIf(_NotificationTextDefault.Length > 0, _NotificationTextDefault, messaggioErrore)
                     _validator.Validate("validation" & Me.Name, True, False)
                     _isValid = False
                 Else
@@ -639,7 +638,7 @@ Partial Public Class VeldalinMaskedEdit
                 End If
             End If
             'Metto la condizione qua sotto perchè se no parte il messaggio a prescindere
-            If ValidationGroup.Length > 0 Then valSetting.ValidationGroup = _validator.ValidationGroups(ValidationGroup)
+            If vecchioGruppo.Length > 0 Then valSetting.ValidationGroup = _validator.ValidationGroups(vecchioGruppo)
         End If
     End Sub
 
@@ -689,36 +688,36 @@ Partial Public Class VeldalinMaskedEdit
             If e.IsValid AndAlso Me.Text.Length = 0 Then
                 _isValid = True
             ElseIf e.IsValid Then
-                Dim videva As String = String.Empty
+                Dim messaggioErrore As String = String.Empty
                 Select Case _tipo2
                     Case typeText.CodiceFiscale
                         'SE LA VALIDAZIONE DI SOPRA HA SUCCESSO VUOL DIRE CHE IL CODICE NELLA FORMA E' CORRETTO....PROCEDIAMO CON IL OSSESSO PER LA SINTATTICA E VERIFICA CON IL COMUNE
                         Dim CF As New clsCodiceFiscale(Text, True)
-                        If Not CF.Valido Then videva = CF.MessaggioErrore
+                        If Not CF.Valido Then messaggioErrore = CF.MessaggioErrore
                         'Validazione del CF ---->>> FINE
                     Case typeText.PartitaIVA
                         'SE LA VALIDAZIONE DI SOPRA HA SUCCESSO VUOL DIRE CHE IL CODICE NELLA FORMA E' CORRETTO....PROCEDIAMO CON IL OSSESSO PER LA SINTATTICA
                         Dim PI As New clsPartitaIVA(Text, True)
-                        If Not PI.Valido Then videva = PI.MessaggioErrore
+                        If Not PI.Valido Then messaggioErrore = PI.MessaggioErrore
                         'Validazione del PI ---->>> FINE
                     Case typeText.CAP
 
                     Case typeText.ATECO
 
                     Case typeText.Data
-                        If Not IsDate(Text) Then videva = "Formato della data non corretto"
+                        If Not IsDate(Text) Then messaggioErrore = "Formato della data non corretto"
                     Case typeText.Ora
                         If Me.Text.Length = 5 Then
                             Dim h() As String = Me.Text.Split(":"c)
-                            If CDbl(h(0)) >= 24 Then videva = "Formato dell'ora non corretto"
-                            If CDbl(h(1)) >= 60 Then videva = "Formato dell'ora non corretto"
+                            If CDbl(h(0)) >= 24 Then messaggioErrore = "Formato dell'ora non corretto"
+                            If CDbl(h(1)) >= 60 Then messaggioErrore = "Formato dell'ora non corretto"
                         End If
                     Case typeText.CodiceCatastale
                 End Select
 
-                If videva.Length > 0 Then
+                If messaggioErrore.Length > 0 Then
                     e.ValidationSettings.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.NotEquals, Text)
-                    e.ValidationSettings.NotificationSettings.Text = videva
+                    e.ValidationSettings.NotificationSettings.Text = messaggioErrore
                     _isValid = False
                     ' A failure here replaces any custom message, so the default text returns on
                     ' the next refresh.
@@ -745,9 +744,9 @@ Partial Public Class VeldalinMaskedEdit
         _msgCustomize = True
         Validazioni.GruppoSpecifico(_validator, Me)
         Dim valSetting As ValidationSettings = _validator.GetValidationSettings(Me)
-        'INFRAGISTICI : Tolgo il test sul ValidationGroup
-        Dim ValidationGroup As String = String.Empty
-        If Not IsNothing(valSetting.ValidationGroup) Then ValidationGroup = valSetting.ValidationGroup.Key
+        'INFRAGISTICS : Tolgo il test sul ValidationGroup
+        Dim vecchioGruppo As String = String.Empty
+        If Not IsNothing(valSetting.ValidationGroup) Then vecchioGruppo = valSetting.ValidationGroup.Key
         valSetting.ValidationGroup = Validator.ValidationGroups("validation" & Me.Name)
         valSetting.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.NotEquals, Text)
         valSetting.NotificationSettings.Text = NotificationText
@@ -761,8 +760,8 @@ Partial Public Class VeldalinMaskedEdit
                 valSetting.ErrorAppearance.ImageBackground = My.Resources.backcolor_correct
         End Select
         'Metto la condizione qua sotto perchè se no parte il messaggio a prescindere
-        If ValidationGroup.Length > 0 Then
-            valSetting.ValidationGroup = Validator.ValidationGroups(ValidationGroup)
+        If vecchioGruppo.Length > 0 Then
+            valSetting.ValidationGroup = Validator.ValidationGroups(vecchioGruppo)
         Else
             ' Without an earlier group the control is left with no group, not in its per-control
             ' group.

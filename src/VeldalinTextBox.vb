@@ -238,7 +238,7 @@ Public Class VeldalinTextBox
 #End Region 'Metodi Pubblici 
 
 #Region "Gestore Eventi"
-    Private Sub VeldalinMaskedEdit_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Enter
+    Private Sub VeldalinTextBox_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Enter
 		If _selezioneOnFocus Then
             Me.SelectAll()
         End If
@@ -410,7 +410,7 @@ Public Class VeldalinTextBox
             'dovuto alla prima condizione personalizzata giudicata errata causerebbe l'aggiunta  
             '*CERTA* delle condizioni personalizzate successive a PRESCINDERE che siano verificate correttamente. 
             If Ris.IsValid Then
-                Dim Err As String = String.Empty
+                Dim messaggioErrore As String = String.Empty
 
                 Select Case _tipo
                     Case SyveRen.VeldalinTextBox.typeText.None 'Nothing
@@ -421,20 +421,20 @@ Public Class VeldalinTextBox
                     Case SyveRen.VeldalinTextBox.typeText.SoloNumeri
                         'Non è valorizzato il controllo o è un numero                        
                         If Not (Me.Text.Trim.Length = 0 OrElse IsNumeric(Me.Text)) Then
-                            Err = "Il valore non è non è nel formato corretto, inserire un numero"
+                            messaggioErrore = "Il valore non è non è nel formato corretto, inserire un numero"
                         End If
                     Case SyveRen.VeldalinTextBox.typeText.PasswordPrivacy 'Nothing
                     Case SyveRen.VeldalinTextBox.typeText.PasswordStrong 'Nothing
                 End Select
 
                 'Applico il testo dell'errore
-                If Err.Length > 0 Then
-                    ' Err is set only for non-empty, non-numeric text. Such text always contains
-                    ' itself, so this condition always fails and forces the error to show.
+                If messaggioErrore.Length > 0 Then
+                    ' messaggioErrore is set only for non-empty, non-numeric text. Such text always
+                    ' contains itself, so this condition always fails and forces the error to show.
                     impostazioniValidazione.Condition = New Infragistics.Win.OperatorCondition(Infragistics.Win.ConditionOperator.DoesNotContain, Me.Text)
                     ' A non-empty NotificationTextDefault takes precedence over the specific
                     ' message.
-                    impostazioniValidazione.NotificationSettings.Text = IIf(_NotificationTextDefault.Length > 0, _NotificationTextDefault, Err)
+                    impostazioniValidazione.NotificationSettings.Text = IIf(_NotificationTextDefault.Length > 0, _NotificationTextDefault, messaggioErrore)
                     Ris = _validator.Validate("validation" & Me.Name, True, False)
                     _isValid = False
                 Else

@@ -65,42 +65,42 @@ Public Module _Validazioni
 
         ' Group, condition and text are changed only for the Validate call below and then put
         ' back, so they must be read first.
-        Dim olup As Infragistics.Win.Misc.ValidationSettings = validator.GetValidationSettings(obj)
+        Dim impostazioni As Infragistics.Win.Misc.ValidationSettings = validator.GetValidationSettings(obj)
         Dim oldgroup As String = String.Empty
-        Dim oldCondition As ICondition = olup.Condition
-        Dim oldText As String = olup.NotificationSettings.Text
-        If Not IsNothing(olup.ValidationGroup) Then
-            oldgroup = olup.ValidationGroup.Key
+        Dim oldCondition As ICondition = impostazioni.Condition
+        Dim oldText As String = impostazioni.NotificationSettings.Text
+        If Not IsNothing(impostazioni.ValidationGroup) Then
+            oldgroup = impostazioni.ValidationGroup.Key
         End If
         ' In its own group, this control is validated alone rather than with every control of its
         ' usual group.
-        olup.ValidationGroup = validator.ValidationGroups("validation" & obj.Name)
-        olup.Condition = New OperatorCondition(ConditionOperator.NotEquals, obj.Text)
-        olup.NotificationSettings.Text = NotificationText
+        impostazioni.ValidationGroup = validator.ValidationGroups("validation" & obj.Name)
+        impostazioni.Condition = New OperatorCondition(ConditionOperator.NotEquals, obj.Text)
+        impostazioni.NotificationSettings.Text = NotificationText
         validator.Validate("validation" & obj.Name, True, False)
         ' The background image is set after validation. Default and Errore keep whatever
         ' appearance the settings already had.
         Select Case tipo
             Case typeValidazioni.Default, typeValidazioni.Errore
             Case typeValidazioni.Segnalazione
-                olup.ErrorAppearance.ImageBackground = My.Resources.backcolor_alert
+                impostazioni.ErrorAppearance.ImageBackground = My.Resources.backcolor_alert
             Case typeValidazioni.Corretto
-                olup.ErrorAppearance.ImageBackground = My.Resources.backcolor_correct
+                impostazioni.ErrorAppearance.ImageBackground = My.Resources.backcolor_correct
         End Select
         ' Without mantieniCondition, or with no earlier condition, the NotEquals condition on the
         ' captured text stays on the control for later validations.
         If mantieniCondition AndAlso Not IsNothing(oldCondition) Then
-            olup.Condition = oldCondition
+            impostazioni.Condition = oldCondition
         End If
-        olup.NotificationSettings.Text = oldText
+        impostazioni.NotificationSettings.Text = oldText
         ' The group is saved by key. An empty key means the control had no group, so it is left
         ' without one.
         If oldgroup.Length > 0 Then
-            olup.ValidationGroup = validator.ValidationGroups.Item(oldgroup)
+            impostazioni.ValidationGroup = validator.ValidationGroups.Item(oldgroup)
         Else 'non aveva un gruppo inizialmente (obbligatorio prima di questa fase)
-            olup.ValidationGroup = Nothing
+            impostazioni.ValidationGroup = Nothing
         End If
-        olup = Nothing
+        impostazioni = Nothing
     End Sub
 
     ''' <summary>
@@ -111,21 +111,21 @@ Public Module _Validazioni
     Public Function ValidateControl(ByVal validator As Infragistics.Win.Misc.UltraValidator, ByVal obj As Object) As Boolean
         Dim ret As Boolean = False
         GruppoSpecifico(validator, obj)
-        Dim ups As Infragistics.Win.Misc.ValidationSettings = validator.GetValidationSettings(obj)
+        Dim impostazioni As Infragistics.Win.Misc.ValidationSettings = validator.GetValidationSettings(obj)
         Dim oldgroup As String = String.Empty
-        If Not IsNothing(ups.ValidationGroup) Then
-            oldgroup = ups.ValidationGroup.Key
+        If Not IsNothing(impostazioni.ValidationGroup) Then
+            oldgroup = impostazioni.ValidationGroup.Key
         End If
         ' This uses the same per-control group swap as ValidateControl's caller above, so the
         ' result reflects this control only.
-        ups.ValidationGroup = validator.ValidationGroups("validation" & obj.Name)
+        impostazioni.ValidationGroup = validator.ValidationGroups("validation" & obj.Name)
         ret = validator.Validate("validation" & obj.Name, True, False).IsValid
         If oldgroup.Length > 0 Then
-            ups.ValidationGroup = validator.ValidationGroups.Item(oldgroup)
+            impostazioni.ValidationGroup = validator.ValidationGroups.Item(oldgroup)
         Else 'non aveva un gruppo inizialmente (obbligatorio prima di questa fase)
-            ups.ValidationGroup = Nothing
+            impostazioni.ValidationGroup = Nothing
         End If
-        ups = Nothing
+        impostazioni = Nothing
         Return ret
     End Function
 
@@ -135,9 +135,9 @@ Public Module _Validazioni
     Public Sub DisableValidate(ByVal validator As Infragistics.Win.Misc.UltraValidator, ByVal obj As Object)
         ' Tag holds the original width. It is restored before the settings are removed so the
         ' control does not stay narrowed.
-        Dim olduptag As Object = validator.GetValidationSettings(obj).Tag 'width Originale
-        If Not IsNothing(olduptag) AndAlso IsNumeric(olduptag) Then
-            obj.Width = CInt(olduptag)
+        Dim larghezzaOriginale As Object = validator.GetValidationSettings(obj).Tag 'width Originale
+        If Not IsNothing(larghezzaOriginale) AndAlso IsNumeric(larghezzaOriginale) Then
+            obj.Width = CInt(larghezzaOriginale)
         End If
         validator.SetValidationSettings(obj, Nothing)
     End Sub
@@ -149,12 +149,12 @@ Public Module _Validazioni
         ' obj.Tag carries a saved copy of the settings. Without that copy nothing is re-enabled.
         If Not IsNothing(obj.Tag) AndAlso TypeOf obj.tag Is Infragistics.Win.Misc.ValidationSettings Then
             validator.SetValidationSettings(obj, obj.Tag)
-            Dim ups As Infragistics.Win.Misc.ValidationSettings = validator.GetValidationSettings(obj)
-            If Not IsNothing(ups.Tag) AndAlso IsNumeric(ups.Tag) Then
-                obj.Width = CInt(ups.Tag)
+            Dim impostazioni As Infragistics.Win.Misc.ValidationSettings = validator.GetValidationSettings(obj)
+            If Not IsNothing(impostazioni.Tag) AndAlso IsNumeric(impostazioni.Tag) Then
+                obj.Width = CInt(impostazioni.Tag)
             End If
             If Not IsNothing(cond) Then
-                ups.Condition = cond
+                impostazioni.Condition = cond
             End If
             ' A fresh clone goes back into Tag, so the next enable reuses these settings,
             ' including any condition just given.
@@ -170,29 +170,29 @@ Public Module _Validazioni
     Public Sub TogliIconaValidazione(ByVal validator As Infragistics.Win.Misc.UltraValidator, ByVal obj As Object)
         If Not IsNothing(validator) Then
             GruppoSpecifico(validator, obj)
-            Dim ups As Infragistics.Win.Misc.ValidationSettings = validator.GetValidationSettings(obj)
+            Dim impostazioni As Infragistics.Win.Misc.ValidationSettings = validator.GetValidationSettings(obj)
             Dim oldgroup As String = String.Empty
-            If Not IsNothing(ups.ValidationGroup) Then
-                oldgroup = ups.ValidationGroup.Key
+            If Not IsNothing(impostazioni.ValidationGroup) Then
+                oldgroup = impostazioni.ValidationGroup.Key
             End If
-            ups.ValidationGroup = validator.ValidationGroups("validation" & obj.Name)
+            impostazioni.ValidationGroup = validator.ValidationGroups("validation" & obj.Name)
             ' Validating an empty, not-required value clears the icon. The real text and required
             ' flag are restored straight after.
-            Dim isRequired As Boolean = ups.IsRequired
+            Dim isRequired As Boolean = impostazioni.IsRequired
             Dim text As String = obj.Text
             obj.Text = String.Empty
-            ups.IsRequired = False
+            impostazioni.IsRequired = False
             validator.Validate("validation" & obj.Name, False, False)
             If isRequired Then
-                ups.IsRequired = isRequired
+                impostazioni.IsRequired = isRequired
             End If
             obj.Text = text
             If oldgroup.Length > 0 Then
-                ups.ValidationGroup = validator.ValidationGroups.Item(oldgroup)
+                impostazioni.ValidationGroup = validator.ValidationGroups.Item(oldgroup)
             Else 'non aveva un gruppo inizialmente (obbligatorio prima di questa fase)
-                ups.ValidationGroup = Nothing
+                impostazioni.ValidationGroup = Nothing
             End If
-            ups = Nothing
+            impostazioni = Nothing
         End If
     End Sub
 
