@@ -157,16 +157,16 @@ Public Class VeldalinZip
             ' Output Stream with uncompressed source states
             _in = New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.Read)
             zipStream = New GZipStream(_in, CompressionMode.Decompress)
-            Dim abCompressedSource(iInputLen - 1) As Byte
+            Dim abDecompressed(iInputLen - 1) As Byte
             Dim iLetti As Integer = 0
             Do While iLetti < iInputLen
-                iLetti += zipStream.Read(abCompressedSource, iLetti, iInputLen - iLetti)
+                iLetti += zipStream.Read(abDecompressed, iLetti, iInputLen - iLetti)
             Loop
             zipStream.Close()
 
             ' Output Original states on the disk
             Dim _out As New FileStream(originalName, FileMode.Create, FileAccess.Write)
-            _out.Write(abCompressedSource, 0, abCompressedSource.Length)
+            _out.Write(abDecompressed, 0, abDecompressed.Length)
             m_Original = _out.Length
             m_Compressed = iCompressedLength
             _out.Close()
@@ -217,16 +217,16 @@ Public Class VeldalinZip
             ' Output Stream with uncompressed source states
             _in = New FileStream(fileName, FileMode.Open, FileAccess.Read, FileShare.Read)
             zipStream = New DeflateStream(_in, CompressionMode.Decompress)
-            Dim abCompressedSource(iInputLen - 1) As Byte
+            Dim abDecompressed(iInputLen - 1) As Byte
             Dim iLetti As Integer = 0
             Do While iLetti < iInputLen
-                iLetti += zipStream.Read(abCompressedSource, iLetti, iInputLen - iLetti)
+                iLetti += zipStream.Read(abDecompressed, iLetti, iInputLen - iLetti)
             Loop
             zipStream.Close()
 
             ' Output Original states on the disk
             Dim _out As New FileStream(originalName, FileMode.Create, FileAccess.Write)
-            _out.Write(abCompressedSource, 0, abCompressedSource.Length)
+            _out.Write(abDecompressed, 0, abDecompressed.Length)
             m_Original = _out.Length
             m_Compressed = iCompressedLength
             _out.Close()
@@ -254,8 +254,7 @@ Public Class VeldalinZip
         ' buffer is read.
         sw.Close()
         zipStream.Close()
-        Dim source() As Byte = ms.ToArray()
-        Return source
+        Return ms.ToArray()
     End Function
 
     Public Shared Function Compress(ByVal file As Byte()) As Byte()
@@ -267,8 +266,7 @@ Public Class VeldalinZip
     End Function
     Public Shared Function compressString(ByVal str As String) As String
         Dim sorgente() As Byte = Compress(str)
-        Dim ret As String = SyveRen.Stringhe._Stringhe.ByteToHexString(sorgente)
-        Return ret
+        Return SyveRen.Stringhe._Stringhe.ByteToHexString(sorgente)
     End Function
     Public Shared Function Decompress(ByVal compressed() As Byte) As String
         Dim memBuffer As New MemoryStream(compressed)
@@ -282,7 +280,6 @@ Public Class VeldalinZip
     Public Shared Function decompressString(ByVal str As String) As String
         ' Reverses compressString: the text is turned back into bytes and then decompressed.
         Dim sorgente() As Byte = SyveRen.Stringhe._Stringhe.HexStringToBytes(str)
-        Dim ret As String = Decompress(sorgente)
-        Return ret
+        Return Decompress(sorgente)
     End Function
 End Class

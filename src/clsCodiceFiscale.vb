@@ -444,12 +444,12 @@ Public Class clsCodiceFiscale
     Dim anno As String
     Dim giorno As String
     Dim mese As String
-    Dim Segn As String
+    Dim letteraMese As String
 
     anno = Right(CStr(Year(CDate(data))), 2)
 
     mese = Format(Month(CDate(data)), "00")
-    Segn = Mid("ABCDEHLMPRST", Month(CDate(data)), 1)
+    letteraMese = Mid("ABCDEHLMPRST", Month(CDate(data)), 1)
 
     If sesso.Trim.ToUpper = "M" Then
       giorno = Format(DateAndTime.Day(CDate(data)), "00")
@@ -457,7 +457,7 @@ Public Class clsCodiceFiscale
       giorno = Format(DateAndTime.Day(CDate(data)) + 40, "00")
     End If
 
-    Return anno + Segn + giorno
+    Return anno + letteraMese + giorno
   End Function
 
   ''' <summary>
@@ -662,7 +662,7 @@ Public Class clsCodiceFiscale
     Dim iAnno As Long
     Dim iMese As Long
     Dim TrovaCar As Boolean
-    Dim strGiorno As String
+    Dim sessoCalcolato As String
     Dim MesiStringa(12) As String
     Dim data As String 'tiene solo anno-mese-giorno
     Dim istanza As String
@@ -761,14 +761,14 @@ Public Class clsCodiceFiscale
     Dim iGiornoMese As Integer
     iGiornoMese = CInt(Val(Right(data, 2)))
     ' if this is a female then subtract off 40 from the day
-    strGiorno = ""
+    sessoCalcolato = ""
     ' Days 1 to 31 are accepted for males and 41 to 71 for females. Values from 32 to 40 and from
     ' 72 up are rejected.
     If iGiornoMese < 32 Then
-      strGiorno = "M"
+      sessoCalcolato = "M"
     ElseIf iGiornoMese > 40 And iGiornoMese < 72 Then
-      strGiorno = "F"
-      iGiornoMese = CInt(iGiornoMese - 40)
+      sessoCalcolato = "F"
+      iGiornoMese = iGiornoMese - 40
     Else
       m_MessaggioErrore = "Il 10° e l' 11° carattere non sono un giorno valido"
       m_Valido = False

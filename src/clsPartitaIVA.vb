@@ -42,7 +42,7 @@ Public Class clsPartitaIVA
     Private Function ControllaPartitaIVA(ByVal Codice As String) As Boolean
         ' variabili locali
         Dim i, vS, vT, vV, x As Integer
-        Dim NUM_CIFRE As Integer
+        Dim cifraControllo As Integer
         ' verifica della lunghezza del codice (11 numeri)
         If Len(Codice) <> 11 OrElse Not Codice Like "###########" Then
             ControllaPartitaIVA = False
@@ -96,10 +96,10 @@ Public Class clsPartitaIVA
             x = vT + vS
             x = x Mod 10
             ' calcola il codice di controllo
-            NUM_CIFRE = (10 - x) Mod 10
+            cifraControllo = (10 - x) Mod 10
             ' The check digit makes the total a multiple of ten. For example, a sum of 37 gives x
             ' = 7 and an expected last digit of 3, while a sum of 40 gives 0.
-            If NUM_CIFRE = Val(Right$(Codice, 1)) Then
+            If cifraControllo = Val(Right$(Codice, 1)) Then
                 ControllaPartitaIVA = True
                 m_Valido = True
                 m_MessaggioErrore = String.Empty

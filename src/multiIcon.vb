@@ -66,12 +66,12 @@ Public Class multiIcon
 	''' per image. A stored width or height of zero means 256, so every entry, 256x256 included,
 	''' is kept and Count keeps matching the image list.
 	''' </summary>
-	Private Sub Initialize(ByVal _icoStream As MemoryStream)
-		_icoStream.Seek(0, SeekOrigin.Begin)
+	Private Sub Initialize(ByVal icoStream As MemoryStream)
+		icoStream.Seek(0, SeekOrigin.Begin)
 
-		_header = New iconHeader(_icoStream)
+		_header = New iconHeader(icoStream)
 		For i As Int32 = 0 To _header.Count - 1
-			_icons.Add(New iconEntry(_header, _icoStream))
+			_icons.Add(New iconEntry(_header, icoStream))
 		Next
 	End Sub
 	Private Function ReadIcoFile(ByVal filename As String) As MemoryStream
@@ -175,7 +175,6 @@ Public Class multiIcon
 	Private Function SalvaOnMemory() As Byte()
 		Dim mem As New MemoryStream
 		Dim bw As New BinaryWriter(mem)
-		Dim nType As Short = 1
 		With bw
 			.Write(_header.Reserved)
 			.Write(Int16.Parse(_header.Type))
@@ -191,12 +190,12 @@ Public Class multiIcon
 				' 256 is stored as 0.
 				.Write(CByte(item.Size.Width Mod 256))
 				.Write(CByte(item.Size.Height Mod 256))
-				.Write(Byte.Parse(item.ColorCount))
-				.Write(Byte.Parse(item.Reserved))
+				.Write(item.ColorCount)
+				.Write(item.Reserved)
 				.Write(Int16.Parse(item.Planes))
-				.Write(Int16.Parse(item.BitCount))
-				.Write(Int32.Parse(item.BytesInRes))
-				.Write(Int32.Parse(offset))
+				.Write(item.BitCount)
+				.Write(item.BytesInRes)
+				.Write(offset)
 				offset += item.BytesInRes
 			Next
 			For Each item As iconEntry In _icons
@@ -344,7 +343,6 @@ Public Class multiIcon
 			Get
 				Dim _msTmp As New MemoryStream
 				Dim bw As New BinaryWriter(_msTmp)
-				Dim nType As Short = 1
 				With bw
 					.Write(_header.Reserved)
 					.Write(Int16.Parse(_header.Type))

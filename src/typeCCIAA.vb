@@ -53,13 +53,13 @@ Public Class typeCCIAA
             cbo.ValueMember = "CodCCIAA"
 
             '----------------------------------------------------------------------------
-            Dim bandComune_ID As String = SELEZIONA_ID
+            Dim codiceSelezionato As String = SELEZIONA_ID
             value = value.Trim.ToUpper
             If Not IsNothing(value) AndAlso value.Length > 0 Then
                 Dim ris As RisultatoCCIAA = Seleziona(value)
 
                 If _Stringhe.Assegna(ris.codCCIAA, "").Length > 0 Then
-                    bandComune_ID = ris.codCCIAA
+                    codiceSelezionato = ris.codCCIAA
                 Else
                     ' A value that matches no single entry is still shown: it is added as an extra
                     ' row with code "--", holding the trimmed, upper-cased text.
@@ -69,7 +69,7 @@ Public Class typeCCIAA
                     nRow("Ordine") = 1
                     _dt.Rows.Add(nRow)
 
-                    bandComune_ID = EXTERNALVALUE_ID
+                    codiceSelezionato = EXTERNALVALUE_ID
                 End If
             End If
 
@@ -88,7 +88,7 @@ Public Class typeCCIAA
                 .Columns.Item("Descrizione").ValueBasedAppearance = condValueAppearance
             End With
             '----------------------------------------------------------------------------
-            cbo.Value = bandComune_ID
+            cbo.Value = codiceSelezionato
         End If
     End Sub
 

@@ -82,10 +82,10 @@ Public Class typeTipoToponimo
 
         If IsNothing(dt) Then Exit Sub
 
-        Dim RigaSelezionata As String = String.Empty
+        Dim filtroSelezionato As String = String.Empty
 
         If IdTipoToponimo > 0 Then
-            RigaSelezionata &= " OR IDTipoToponimo = " & IdTipoToponimo
+            filtroSelezionato &= " OR IDTipoToponimo = " & IdTipoToponimo
         End If
 
         Dim dtReturn As DataTable
@@ -94,7 +94,7 @@ Public Class typeTipoToponimo
         AggiungiSeleziona(dtReturn, obbligatorio)
 
         dtReturn.DefaultView.Sort = "Ordine, Descrizione"
-        dtReturn.DefaultView.RowFilter = "(Attivo = 1 AND (IdTipoToponimoBase Is Null OR IdTipoToponimoBase = 0)) " & RigaSelezionata
+        dtReturn.DefaultView.RowFilter = "(Attivo = 1 AND (IdTipoToponimoBase Is Null OR IdTipoToponimoBase = 0)) " & filtroSelezionato
 
         cbo.Value = String.Empty
 

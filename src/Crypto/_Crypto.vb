@@ -11,36 +11,36 @@ Public Module _Crypto
 
 #Region "crittografia MELLAVO"
 	Public Function CodificaMELLAVO(ByVal stringa As String) As String
-		Dim des As New TripleDESCryptoServiceProvider()
+		Dim tripleDes As New TripleDESCryptoServiceProvider()
 
 		'****************************************************************
 		' Impostare la chiave e il vettore di inizializzazione  IV (Initialization Vector)
 		'****************************************************************
-		des.Key = ASCIIEncoding.ASCII.GetBytes(CHIAVE_MELLAVO)
-		des.IV = ASCIIEncoding.ASCII.GetBytes(CHIAVE_IV)
+		tripleDes.Key = ASCIIEncoding.ASCII.GetBytes(CHIAVE_MELLAVO)
+		tripleDes.IV = ASCIIEncoding.ASCII.GetBytes(CHIAVE_IV)
 
-		Dim plaintextBytes As Byte() = ASCIIEncoding.UTF8.GetBytes(stringa)
-		Dim cipherBytes As Byte() = des.CreateEncryptor().TransformFinalBlock(plaintextBytes, 0, plaintextBytes.Length)
+		Dim plaintextBytes As Byte() = Encoding.UTF8.GetBytes(stringa)
+		Dim cipherBytes As Byte() = tripleDes.CreateEncryptor().TransformFinalBlock(plaintextBytes, 0, plaintextBytes.Length)
 
 		Return Convert.ToBase64String(cipherBytes)
 	End Function
 
 	Public Function DecodificaMELLAVO(ByVal stringa As String) As String
-		Dim des As New TripleDESCryptoServiceProvider()
+		Dim tripleDes As New TripleDESCryptoServiceProvider()
 
 		'****************************************************************
 		' Impostare la chiave e il vettore di inizializzazione IV (Initialization Vector)
 		'****************************************************************
-		des.Key = ASCIIEncoding.ASCII.GetBytes(CHIAVE_MELLAVO)
-		des.IV = ASCIIEncoding.ASCII.GetBytes(CHIAVE_IV)
+		tripleDes.Key = ASCIIEncoding.ASCII.GetBytes(CHIAVE_MELLAVO)
+		tripleDes.IV = ASCIIEncoding.ASCII.GetBytes(CHIAVE_IV)
 
 		Dim decryptedString As String
 
 		Try
 			Dim cipherBytes As Byte() = Convert.FromBase64String(stringa)
-			Dim plaintextBytes As Byte() = des.CreateDecryptor.TransformFinalBlock(cipherBytes, 0, cipherBytes.Length)
+			Dim plaintextBytes As Byte() = tripleDes.CreateDecryptor.TransformFinalBlock(cipherBytes, 0, cipherBytes.Length)
 
-			decryptedString = System.Text.ASCIIEncoding.UTF8.GetString(plaintextBytes)
+			decryptedString = Encoding.UTF8.GetString(plaintextBytes)
 		Catch ex As Exception
 			decryptedString = stringa
 		End Try
@@ -80,7 +80,7 @@ Public Module _Crypto
 		'Declare buffers
 		Dim dataBuffer() As Byte
 		Dim hashBuffer() As Byte
-		Dim format As String
+		Dim hash As String
 
 		'Get buffer and encode data with chosen encoder
 		Dim myEnc As Object = GetEncoder(Enc, TipoEncoder)
@@ -92,16 +92,16 @@ Public Module _Crypto
 		Try
 			hashBuffer = crypt.ComputeHash(dataBuffer)             ' Get hash for buffer
 		Catch
-			format = "::conversion error!::"
+			hash = "::conversion error!::"
 		End Try
 
 		If (HexOutput = True) Then
-			format = ByteToHex(hashBuffer)                          ' Convert hash to hex value
+			hash = ByteToHex(hashBuffer)                          ' Convert hash to hex value
 		Else
-			format = myEnc.GetString(hashBuffer)                    ' Hash value to standard 8 bit
+			hash = myEnc.GetString(hashBuffer)                    ' Hash value to standard 8 bit
 		End If
 
-		Return (format)
+		Return (hash)
 	End Function
 
 	'Convert byte to hex
@@ -165,9 +165,9 @@ Public Module _Crypto
 	End Enum
 
 	Private Function MD5Hash(ByVal value As String) As Byte()
-		Dim cipher As MD5CryptoServiceProvider = New MD5CryptoServiceProvider()
+		Dim md5 As MD5CryptoServiceProvider = New MD5CryptoServiceProvider()
 
-		Return cipher.ComputeHash(Encoding.ASCII.GetBytes(value))
+		Return md5.ComputeHash(Encoding.ASCII.GetBytes(value))
 	End Function
 
 	''' <summary>
@@ -320,8 +320,8 @@ Public Module _Crypto
 		Dim pubKey As String = RSA.ToXmlString(False)
 		Dim priKey As String = RSA.ToXmlString(True)
 		cipherbytes = RSA.Encrypt(plaintext, padding)
-		Dim test As RSAParameters = RSA.ExportParameters(True)
-		Dim DPtestDercher As Byte() = test.DP
+		Dim parametriRsa As RSAParameters = RSA.ExportParameters(True)
+		Dim esponenteDP As Byte() = parametriRsa.DP
 		RSA.Clear()
 
 		Return cipherbytes

@@ -82,27 +82,27 @@ CONTROLLO_DATA:
     '''' Lo separiamo e lo controlliamo
     '''' </summary>
     Public Function StringToTimeSpan(ByVal time As String) As TimeSpan
-        Dim Time_OK As String() = time.Split(":")
-        If Time_OK.Length < 2 Or Time_OK.Length > 3 Then Throw New InvalidCastException
+        Dim parti As String() = time.Split(":")
+        If parti.Length < 2 Or parti.Length > 3 Then Throw New InvalidCastException
 
-        If Not IsNumeric(Time_OK(0)) Then Return Nothing
-        If Not IsNumeric(Time_OK(1)) Then Return Nothing
-        If Time_OK.Length = 3 Then If Not IsNumeric(Time_OK(2)) Then Return Nothing
+        If Not IsNumeric(parti(0)) Then Return Nothing
+        If Not IsNumeric(parti(1)) Then Return Nothing
+        If parti.Length = 3 Then If Not IsNumeric(parti(2)) Then Return Nothing
 
         'Controllo di validità e ritorno!
-        If CDbl(Time_OK(0)) < 0 Or _
-           CDbl(Time_OK(0)) > 23 Or _
-           CDbl(Time_OK(1)) < 0 Or _
-           CDbl(Time_OK(1)) > 59 Or _
-           (Time_OK.Length = 3 AndAlso _
-           (CDbl(Time_OK(2)) < 0 OrElse _
-            CDbl(Time_OK(2)) > 59)) _
+        If CDbl(parti(0)) < 0 Or _
+           CDbl(parti(0)) > 23 Or _
+           CDbl(parti(1)) < 0 Or _
+           CDbl(parti(1)) > 59 Or _
+           (parti.Length = 3 AndAlso _
+           (CDbl(parti(2)) < 0 OrElse _
+            CDbl(parti(2)) > 59)) _
             Then Throw New InvalidCastException
         'Se arriva qui allora è un formato valido.
-        If Time_OK.Length = 3 Then
-            Return New TimeSpan(CInt(Time_OK(0)), CInt(Time_OK(1)), CInt(Time_OK(2)))
+        If parti.Length = 3 Then
+            Return New TimeSpan(CInt(parti(0)), CInt(parti(1)), CInt(parti(2)))
         Else
-            Return New TimeSpan(CInt(Time_OK(0)), CInt(Time_OK(1)), 0)
+            Return New TimeSpan(CInt(parti(0)), CInt(parti(1)), 0)
         End If
     End Function
 

@@ -191,14 +191,14 @@ Public Module _Databases
 
 #Region "Data Table Statiche"
 
-    Dim _dtShared As System.Data.DataTable = Nothing
+    Dim _dtComuni As System.Data.DataTable = Nothing
     Friend ReadOnly Property DataTable_Comuni As System.Data.DataTable
         Get
-            If IsNothing(_dtShared) Then
+            If IsNothing(_dtComuni) Then
 
-                _dtShared = SyveRen.Databases.TbComuni._TbComuni.CaricaDataTable
+                _dtComuni = SyveRen.Databases.TbComuni._TbComuni.CaricaDataTable
             End If
-            Return _dtShared
+            Return _dtComuni
         End Get
     End Property
 

@@ -297,16 +297,16 @@ Namespace Stampe
         Public Function HideTabs(ByVal controls As Control.ControlCollection) As Boolean
             Try
                 Dim tc As TabControl
-                Dim obj As Object
-                Dim obj2 As Object
+                Dim ctrl As Object
+                Dim ctrlFiglio As Object
 
                 tc = Nothing
                 ' Only the last TabControl found inside a PageView is used.
-                For Each obj In controls
-                    If obj.GetType() Is GetType(CrystalDecisions.Windows.Forms.PageView) Then
-                        For Each obj2 In obj.controls
-                            If obj2.GetType() Is GetType(TabControl) Then
-                                tc = obj2
+                For Each ctrl In controls
+                    If ctrl.GetType() Is GetType(CrystalDecisions.Windows.Forms.PageView) Then
+                        For Each ctrlFiglio In ctrl.controls
+                            If ctrlFiglio.GetType() Is GetType(TabControl) Then
+                                tc = ctrlFiglio
                             End If
                         Next
                     End If

@@ -161,7 +161,7 @@ Public Module _Stringhe
         For Millesimo = 3 To 0 Step -1
             Dim tmp As Double
 
-            tmp = Numero / CType(1000 ^ Millesimo, Double)
+            tmp = Numero / 1000 ^ Millesimo
 
             migliaia = Int(tmp)
             If migliaia > 0 Then
@@ -225,7 +225,7 @@ Public Module _Stringhe
                         End If
                 End Select
 
-                Numero = Numero - migliaia * CType(1000 ^ Millesimo, Double)
+                Numero = Numero - migliaia * 1000 ^ Millesimo
 
             End If
 

@@ -85,7 +85,7 @@ Public MustInherit Class Parser
         If IsNothing(oElement) Then
             ' Only a direct child is created, with nodeName used as its element name, so a path
             ' that may be missing must be a single plain name.
-            oElement = CType(parentNode.OwnerDocument.CreateElement(nodeName), XmlElement)
+            oElement = parentNode.OwnerDocument.CreateElement(nodeName)
             parentNode.AppendChild(oElement)
         End If
 
@@ -185,7 +185,7 @@ Public MustInherit Class Parser
                     sPath &= "/" & aPath(i)
                     oElement = DirectCast(_xmlDoc.SelectSingleNode(sPath), XmlElement)
                     If IsNothing(oElement) Then
-                        oElement = CType(_xmlDoc.CreateElement(aPath(i)), XmlElement)
+                        oElement = _xmlDoc.CreateElement(aPath(i))
                         If IsNothing(oLastParent) Then
                             ' A top-level element can only be appended while the document has no
                             ' root; if the first segment differs from an existing root,
@@ -218,7 +218,7 @@ Public MustInherit Class Parser
         ' A missing element and a missing attribute both return an empty string.
         If IsNothing(oElement) Then Return String.Empty
 
-        Dim Attr As System.Xml.XmlAttribute = CType(oElement.Attributes(AttrName), XmlAttribute)
+        Dim Attr As System.Xml.XmlAttribute = oElement.Attributes(AttrName)
         If IsNothing(Attr) Then Return String.Empty
         Return Attr.Value
     End Function
@@ -260,7 +260,7 @@ Public MustInherit Class Parser
                         Else
                             sNodeName = aPath(i)
                         End If
-                        oElement = CType(_xmlDoc.CreateElement(sNodeName), XmlElement)
+                        oElement = _xmlDoc.CreateElement(sNodeName)
                         If Not IsNothing(aAttr) Then
                             For j As Integer = 0 To aAttr.Length - 1
                                 Dim sAttrName As String = aAttr(j).Split(CChar("="))(0).Replace("@", "").Trim

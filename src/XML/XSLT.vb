@@ -110,7 +110,7 @@ Public Class XSLT
 
         Dim oXslTransform As New XslCompiledTransform()
         Dim xpd As New XPathDocument(oXmlTextReader)
-        Dim xslStream As MemoryStream = New MemoryStream()
+        Dim outputStream As MemoryStream = New MemoryStream()
         Dim oXmlReaderXsl As XmlReader
 
         Dim settings As New XmlReaderSettings()
@@ -125,7 +125,7 @@ Public Class XSLT
             oXslTransform.Load(oXmlReaderXsl)
             ' No XsltArgumentList is passed, so stylesheet parameters keep their default values
             ' and no extension objects are available.
-            oXslTransform.Transform(xpd, Nothing, xslStream)
+            oXslTransform.Transform(xpd, Nothing, outputStream)
         Catch oEx As Exception
             ' A stylesheet that does not compile, or a transform that fails, reaches the caller.
             Throw
@@ -138,10 +138,10 @@ Public Class XSLT
         End Try
 
         ' Rewind so the returned reader starts at the first byte of the output.
-        xslStream.Position = 0
+        outputStream.Position = 0
 
         ' The caller owns the returned reader and must close it to release the output stream.
-        Dim oRet As StreamReader = New StreamReader(xslStream)
+        Dim oRet As StreamReader = New StreamReader(outputStream)
         Return oRet
     End Function
 
@@ -166,7 +166,7 @@ Public Class XSLT
 
         Dim oXslTransform As New XslCompiledTransform()
         Dim xpd As New XPathDocument(oXmlTextReader)
-        Dim xslStream As MemoryStream = New MemoryStream()
+        Dim outputStream As MemoryStream = New MemoryStream()
         Dim oXmlReaderXsl As XmlReader
 
         Dim settings As New XmlReaderSettings()
@@ -177,7 +177,7 @@ Public Class XSLT
         Try
             ' apply the stylesheet to the XML 
             oXslTransform.Load(oXmlReaderXsl)
-            oXslTransform.Transform(xpd, Nothing, xslStream)
+            oXslTransform.Transform(xpd, Nothing, outputStream)
         Catch oEx As Exception
             ' A stylesheet that does not compile, or a transform that fails, reaches the caller.
             Throw
@@ -188,9 +188,9 @@ Public Class XSLT
             oCloneXmlDoc.Dispose()
         End Try
 
-        xslStream.Position = 0
+        outputStream.Position = 0
 
-        Dim oRet As StreamReader = New StreamReader(xslStream)
+        Dim oRet As StreamReader = New StreamReader(outputStream)
         Return oRet
     End Function
 

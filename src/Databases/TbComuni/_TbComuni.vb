@@ -159,20 +159,20 @@ Public Module _TbComuni
     Private Sub AggiungiEsterno(ByRef dt As DataTable, ByVal value As String)
         ' Only one '--' row is ever created. Later calls just overwrite its text.
         If dt.Select("coCatCas = '" & EXTERNALVALUE_ID & "'").Length = 0 Then
-            Dim drVuoto As DataRow = dt.NewRow
+            Dim drEsterno As DataRow = dt.NewRow
 
-            drVuoto("CoCatCas") = EXTERNALVALUE_ID
-            drVuoto("CoProvin") = String.Empty
-            drVuoto("CoProvinDescri") = String.Empty
-            drVuoto("CoCAP") = String.Empty
-            drVuoto("CoCAPGenerico") = True
-            drVuoto("CoCan") = DBNull.Value
-            drVuoto("CoCRE") = 0
+            drEsterno("CoCatCas") = EXTERNALVALUE_ID
+            drEsterno("CoProvin") = String.Empty
+            drEsterno("CoProvinDescri") = String.Empty
+            drEsterno("CoCAP") = String.Empty
+            drEsterno("CoCAPGenerico") = True
+            drEsterno("CoCan") = DBNull.Value
+            drEsterno("CoCRE") = 0
             ' Ordine 1 sorts this row among the real municipalities by name, not at the top.
-            drVuoto("Ordine") = 1
-            drVuoto("Includi") = False
+            drEsterno("Ordine") = 1
+            drEsterno("Includi") = False
 
-            dt.Rows.Add(drVuoto)
+            dt.Rows.Add(drEsterno)
         End If
 
         For Each dr As DataRow In dt.Select("coCatCas = '" & EXTERNALVALUE_ID & "'")
@@ -248,31 +248,31 @@ Public Module _TbComuni
 
         value = _Databases.SqlInjection(value.Trim).ToUpper
 
-        Dim d() As DataRow = Nothing
+        Dim righe() As DataRow = Nothing
 
         ' The input shape picks the column: one letter plus three digits is a cadastral code, and
         ' six digits is an ISTAT code. Anything else is matched against the name.
         If System.Text.RegularExpressions.Regex.IsMatch(value, "^[A-Z]\d{3}$") Then ' Cod.Cat.
-            d = _Databases.DataTable_Comuni.Select("CoCatCas = '" & value & "'", "", DataViewRowState.CurrentRows)
+            righe = _Databases.DataTable_Comuni.Select("CoCatCas = '" & value & "'", "", DataViewRowState.CurrentRows)
         ElseIf System.Text.RegularExpressions.Regex.IsMatch(value, "^(\d{3})(\d{3})$") Then ' Cod.Istat.
-            d = _Databases.DataTable_Comuni.Select("CoCodIstat = '" & value & "'", "", DataViewRowState.CurrentRows)
+            righe = _Databases.DataTable_Comuni.Select("CoCodIstat = '" & value & "'", "", DataViewRowState.CurrentRows)
         Else ' Descrizione
             ' Name matching gets looser step by step: exact, then prefix, then suffix, then
             ' contains. It stops at the first step that yields exactly one row.
-            d = _Databases.DataTable_Comuni.Select("CoDescri = '" & value & "'", "", DataViewRowState.CurrentRows)
-            If d.Length <> 1 Then d = _Databases.DataTable_Comuni.Select("CoDescri LIKE '" & value & "%'", "", DataViewRowState.CurrentRows)
-            If d.Length <> 1 Then d = _Databases.DataTable_Comuni.Select("CoDescri LIKE '%" & value & "'", "", DataViewRowState.CurrentRows)
-            If d.Length <> 1 Then d = _Databases.DataTable_Comuni.Select("CoDescri LIKE '%" & value & "%'", "", DataViewRowState.CurrentRows)
+            righe = _Databases.DataTable_Comuni.Select("CoDescri = '" & value & "'", "", DataViewRowState.CurrentRows)
+            If righe.Length <> 1 Then righe = _Databases.DataTable_Comuni.Select("CoDescri LIKE '" & value & "%'", "", DataViewRowState.CurrentRows)
+            If righe.Length <> 1 Then righe = _Databases.DataTable_Comuni.Select("CoDescri LIKE '%" & value & "'", "", DataViewRowState.CurrentRows)
+            If righe.Length <> 1 Then righe = _Databases.DataTable_Comuni.Select("CoDescri LIKE '%" & value & "%'", "", DataViewRowState.CurrentRows)
         End If
 
         ' Zero or several matches give an empty structure. Callers detect this through an empty
         ' CodCat, not through Nothing.
-        If IsNothing(d) OrElse d.Length <> 1 Then Return Nothing
+        If IsNothing(righe) OrElse righe.Length <> 1 Then Return Nothing
 
         Dim res As typeComune
 
-        ' Runs exactly once, because d holds a single row here.
-        For Each dr As DataRow In d
+        ' Runs exactly once, because righe holds a single row here.
+        For Each dr As DataRow In righe
             res.CodCat = dr("coCatCas")
             res.Descrizione = Stringhe.Assegna(dr("coDescri"), "")
             res.Provincia = Stringhe.Assegna(dr("coProvin"), "")
@@ -300,7 +300,7 @@ Public Module _TbComuni
             ' becomes 17 (Trentino_Alto_Adige), and Veneto 21 becomes 20 (Veneto).
             If CInt(res.Regione) = typeRegioni_730.Bolzano Then
                 res.Regione = typeRegioni.Trentino_Alto_Adige
-            ElseIf res.Regione > 3 Then
+            ElseIf res.Regione > typeRegioni_730.Bolzano Then
                 res.Regione = res.Regione - 1
             End If
         Next
@@ -445,9 +445,9 @@ Public Module _TbComuni
             dtC.DefaultView.RowFilter = "CoProvin <> ''"
 
 
-            Dim appoggioData = Format$(data, "yyyy-MM-dd")
+            Dim dataFiltro = Format$(data, "yyyy-MM-dd")
             ' Applies the same inclusive validity-date rule as the municipality loader.
-            dtC.DefaultView.RowFilter &= String.Format(" AND ((DataInizioVal <= '{0}') AND (DataFineVal IS NULL OR DataFineVal >= '{0}'))", appoggioData)
+            dtC.DefaultView.RowFilter &= String.Format(" AND ((DataInizioVal <= '{0}') AND (DataFineVal IS NULL OR DataFineVal >= '{0}'))", dataFiltro)
 
 
             Dim dtP As DataTable = dtC.DefaultView.ToTable(True, {"CoProvin", "CoProvinDescri", "Ordine"})

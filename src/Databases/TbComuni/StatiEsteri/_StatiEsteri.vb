@@ -186,34 +186,34 @@ Public Module _StatiEsteri
         If IsNothing(DataTable_Comuni) Then Exit Function
 
         value = SqlInjection(value.Trim).ToUpper
-        Dim rr() As DataRow = Nothing
+        Dim righe() As DataRow = Nothing
 
         If System.Text.RegularExpressions.Regex.IsMatch(value, "^[A-Z]\d{3}$") Then
             'Ricerca per codice catastale
-            rr = DataTable_Comuni.Select("CoProvin = '' AND CoCatCas = '" & value & "'", "", DataViewRowState.CurrentRows)
+            righe = DataTable_Comuni.Select("CoProvin = '' AND CoCatCas = '" & value & "'", "", DataViewRowState.CurrentRows)
         Else
             'Ricerca per nome esatto
-            rr = DataTable_Comuni.Select("CoProvin = '' AND CoDescri = '" & value & "'", "", DataViewRowState.CurrentRows)
+            righe = DataTable_Comuni.Select("CoProvin = '' AND CoDescri = '" & value & "'", "", DataViewRowState.CurrentRows)
             'Ricerca per nome dall'inizio
-            If rr.Length <> 1 Then
-                rr = DataTable_Comuni.Select("CoProvin = '' AND CoDescri LIKE '" & value & "%'", "", DataViewRowState.CurrentRows)
+            If righe.Length <> 1 Then
+                righe = DataTable_Comuni.Select("CoProvin = '' AND CoDescri LIKE '" & value & "%'", "", DataViewRowState.CurrentRows)
             End If
             'Ricerca per nome dal finale
-            If rr.Length <> 1 Then
-                rr = DataTable_Comuni.Select("CoProvin = '' AND CoDescri LIKE '%" & value & "'", "", DataViewRowState.CurrentRows)
+            If righe.Length <> 1 Then
+                righe = DataTable_Comuni.Select("CoProvin = '' AND CoDescri LIKE '%" & value & "'", "", DataViewRowState.CurrentRows)
             End If
             'Ricerche per contenimento
-            If rr.Length <> 1 Then
-                rr = DataTable_Comuni.Select("CoProvin = '' AND CoDescri LIKE '%" & value & "%'", "", DataViewRowState.CurrentRows)
+            If righe.Length <> 1 Then
+                righe = DataTable_Comuni.Select("CoProvin = '' AND CoDescri LIKE '%" & value & "%'", "", DataViewRowState.CurrentRows)
             End If
         End If
 
         ' Zero or several matches, or no table, return an empty structure whose CodCat is Nothing,
         ' which callers test.
-        If IsNothing(rr) OrElse rr.Length <> 1 Then Exit Function
+        If IsNothing(righe) OrElse righe.Length <> 1 Then Exit Function
 
         Dim r As typeStatoEstero
-        For Each nr As DataRow In rr
+        For Each nr As DataRow In righe
             r.CodCat = CStr(nr.Item("coCatCas"))
             r.Descrizione = Stringhe._Stringhe.Assegna(nr.Item("coDescri"), "")
             r.isEstinto = CBool(nr.Item("coCan"))
