@@ -269,12 +269,12 @@ Public Class myForm
 
 #Region "StatoChanged Event"
 
-    Private Sub ChangeStato(ByVal newType As typestato)
+    Private Sub ChangeStato(ByVal newStato As typestato)
 
         ' No event is raised when the state does not actually change.
-        If newType = _Stato Then Exit Sub
+        If newStato = _Stato Then Exit Sub
 
-        _Stato = newType
+        _Stato = newStato
 
         RaiseEvent StatoChanged()
 
@@ -633,7 +633,7 @@ Public Class myForm
 
                     Else
 
-                        VeldalinTaskbar.ProgressBar.Value = 0
+                        VeldalinTaskbar.ProgressBar.Value = PROGRESSBAR_MIN
                         VeldalinTaskbar.ProgressBar.Status = TaskbarProgressBarState.NoProgress
                     End If
 
@@ -679,7 +679,7 @@ Public Class myForm
 
             VeldalinTaskbar.SetOverlayIcon(Nothing, Nothing)
 
-            VeldalinTaskbar.ProgressBar.Value = 0
+            VeldalinTaskbar.ProgressBar.Value = PROGRESSBAR_MIN
             VeldalinTaskbar.ProgressBar.Status = TaskbarProgressBarState.NoProgress
 
         End Sub
@@ -712,7 +712,7 @@ Public Class myForm
                 VeldalinTaskbar.ProgressBar.Status = _OLD.Progress.Status
             Else
                 VeldalinTaskbar.ProgressBar.Max = PROGRESSBAR_MAX
-                VeldalinTaskbar.ProgressBar.Value = 0
+                VeldalinTaskbar.ProgressBar.Value = PROGRESSBAR_MIN
                 VeldalinTaskbar.ProgressBar.Status = TaskbarProgressBarState.NoProgress
             End If
 
@@ -832,7 +832,7 @@ Public Class myForm
         Public Class typeProgress
 
             Private _Max As Int32 = PROGRESSBAR_MAX
-            Private _Value As Int32 = 0
+            Private _Value As Int32 = PROGRESSBAR_MIN
 
             ''' <summary>
             ''' Each status maps directly onto a taskbar progress state, so values can be passed
@@ -941,8 +941,8 @@ Public Class myForm
     ''' This is Friend so code elsewhere in the assembly can raise the click on the form that owns
     ''' the button.
     ''' </summary>
-    Friend Sub TaskbarButton_Clicked(ByVal e As myFormTaskbar.typeButton)
-        RaiseEvent TaskbarButton_Click(Me, New myFormTaskbar.Button_ClickedEventArgs(e))
+    Friend Sub TaskbarButton_Clicked(ByVal button As myFormTaskbar.typeButton)
+        RaiseEvent TaskbarButton_Click(Me, New myFormTaskbar.Button_ClickedEventArgs(button))
     End Sub
 
 #End Region

@@ -803,8 +803,8 @@ Public Class ucPulsantiera
             ' label x = 8 and width 136. It is hidden when no space remains.
             Dim _pos_left As New Point(8, 5)
             Dim _pos_right As New Point(Me.gbPulsanti.Width, 6)
-            For Each obj As String In _buttons
-                With Me.gbPulsanti.Controls(obj)
+            For Each key As String In _buttons
+                With Me.gbPulsanti.Controls(key)
                     If .Visible Then
                         If .Anchor = (AnchorStyles.Bottom Or AnchorStyles.Left) AndAlso _pos_left.X <= .Left Then
                             _pos_left.X = .Location.X + .Size.Width + 8
@@ -980,8 +980,8 @@ Public Class ucPulsantiera
             Dim _last_position As New Point(8, 6), _end_position As New Size(Me.gbPulsanti.Width, 22)
             ' Same gap search as CalcolaDescrizione. Example: group width 332 with Save visible at
             ' 152 gives a bar at x = 8 with width 144 - 8 = 136.
-            For Each obj As String In _buttons
-                With Me.gbPulsanti.Controls(obj)
+            For Each key As String In _buttons
+                With Me.gbPulsanti.Controls(key)
                     If .Visible Then
                         If .Anchor = (AnchorStyles.Bottom Or AnchorStyles.Left) AndAlso _last_position.X <= .Left Then
                             _last_position.X = .Location.X + .Size.Width + 8

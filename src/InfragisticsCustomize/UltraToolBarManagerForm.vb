@@ -21,12 +21,12 @@ Public Class UltraToolBarManagerForm
     End Sub
 
     Public Sub New(ByVal icon As Icon)
-        Dim x As New MemoryStream()
-        icon.Save(x)
+        Dim ms As New MemoryStream()
+        icon.Save(ms)
         ' Save leaves the stream at its end, and reading starts from the current position.
-        x.Position = 0
+        ms.Position = 0
         ' The stream is left open because the image reads from it for its whole lifetime.
-        Me._image = Image.FromStream(x)
+        Me._image = Image.FromStream(ms)
     End Sub
 
 #Region "IUIElementCreationFilter Members"

@@ -125,14 +125,12 @@ Namespace InfragisticsCustomize
             If multiCico.Header.Count = 1 Then
                 _image = multiCico(0).Icon.ToBitmap
             Else
-                Dim cico As Drawing.Icon = Nothing
                 For i As Integer = 0 To multiCico.Header.Count - 1
                     ' Comparing the string forms compares both width and height. The entry's own size
                     ' is read, so no Icon is built for entries that are not chosen (a 256-pixel one
                     ' can't be built under Mono).
                     If multiCico(i).Size.ToString = New Size(32, 32).ToString Then
-                        cico = multiCico(i).Icon
-                        _image = cico.ToBitmap
+                        _image = multiCico(i).Icon.ToBitmap
                         Exit For
                     End If
                 Next
@@ -199,12 +197,12 @@ Namespace InfragisticsCustomize
 
                         grandezza = SyveRen.Stringhe._Stringhe.MeasureString(applica_user.Text, New Font(applica_user.FontData.Name, applica_user.FontData.SizeInPoints, IIf(applica_user.FontData.Bold = DefaultableBoolean.True, FontStyle.Bold, FontStyle.Regular) + IIf(applica_user.FontData.Italic = DefaultableBoolean.True, FontStyle.Italic, FontStyle.Regular), GraphicsUnit.Point))
                         lunghezzaUser = CInt(Math.Ceiling(grandezza.Width))
-                        Dim vox As New DeliverTextUIElement(parent.Parent, "utente", applica_user, New Rectangle(0, 0, 100, 50))
+                        Dim elementoUtente As New DeliverTextUIElement(parent.Parent, "utente", applica_user, New Rectangle(0, 0, 100, 50))
                         ' Right-aligned with an 8 px margin: caption width 1000 and text width 60
                         ' give X = 932. The rectangle passed to the constructor is only a
                         ' placeholder.
-                        vox.Rect = New Rectangle(parent.Parent.Rect.Width - lunghezzaUser - 8, 27, lunghezzaUser, 20)
-                        parent.Parent.ChildElements.Add(vox)
+                        elementoUtente.Rect = New Rectangle(parent.Parent.Rect.Width - lunghezzaUser - 8, 27, lunghezzaUser, 20)
+                        parent.Parent.ChildElements.Add(elementoUtente)
 
                         applica_etic.Text = "Utente:"
                         applica_etic.FontData.Name = "Tahoma"
@@ -212,11 +210,11 @@ Namespace InfragisticsCustomize
 
                         grandezza = SyveRen.Stringhe._Stringhe.MeasureString(applica_etic.Text, New Font(applica_etic.FontData.Name, applica_etic.FontData.SizeInPoints, IIf(applica_etic.FontData.Bold = DefaultableBoolean.True, FontStyle.Bold, FontStyle.Regular) + IIf(applica_etic.FontData.Italic = DefaultableBoolean.True, FontStyle.Italic, FontStyle.Regular), GraphicsUnit.Point))
                         lunghezzaUser = CInt(Math.Ceiling(grandezza.Width))
-                        Dim vox2 As New DeliverTextUIElement(parent.Parent, "utente2", applica_etic, New Rectangle(0, 0, 100, 50))
+                        Dim elementoEtichetta As New DeliverTextUIElement(parent.Parent, "utente2", applica_etic, New Rectangle(0, 0, 100, 50))
                         ' The label sits left of the user name and overlaps it by 5 px: a 50 px
                         ' label before a name at X = 932 starts at X = 887.
-                        vox2.Rect = New Rectangle(vox.Rect.X - lunghezzaUser + 5, 27, lunghezzaUser, 20)
-                        parent.Parent.ChildElements.Add(vox2)
+                        elementoEtichetta.Rect = New Rectangle(elementoUtente.Rect.X - lunghezzaUser + 5, 27, lunghezzaUser, 20)
+                        parent.Parent.ChildElements.Add(elementoEtichetta)
                     End If
                 End If
                 'Not re-parenting this icon and text
